@@ -1,0 +1,233 @@
+Option Explicit On
+
+''' <summary>
+''' One skill line. Values are stored as in clsSet: item 0 is the position, item 1 is the value.
+''' </summary>
+Public Class clsSkill
+
+    Private m_Values As New clsHash
+    Private m_Row As DataRow
+    Private m_Unique As Long
+
+    ''' <summary>
+    ''' Stays 0 until CopyTo is given a row.
+    ''' </summary>
+    Public Function GetUnique() As Long
+        GetUnique = m_Unique
+    End Function
+
+    Public Sub New(Optional ByVal NpcLine As String = "")
+        Parse(NpcLine)
+    End Sub
+
+    Public Sub AddProperty(ByVal pStr As String)
+        Try
+            AddPropertyValue(m_Values, pStr)
+        Catch
+            ' A failing property is dropped after breaking into the debugger; parsing continues.
+            Debugger.Break()
+        End Try
+    End Sub
+
+    Public Sub Parse(ByVal NpcLine As String)
+        Dim Properties As ArrayList = GetProperties(NpcLine)
+        Dim KeyValues As ArrayList = RemoveEmptyProperties(SplitString(RemoveProperties(NpcLine, Properties), " "))
+
+        ' Every space-separated token must be a key=value property. Any leftover text rejects the
+        ' whole line and leaves the skill empty.
+        If KeyValues.Count <> 0 Then
+            Log("Error: Line is not parsed correctly")
+            Log("[" + NpcLine + "]")
+            Log("Line skipped")
+            Log("")
+            Exit Sub
+        End If
+
+        For Each Str As String In Properties
+            AddProperty(Str)
+        Next
+    End Sub
+
+    Public Sub CopyTo(ByRef Row As DataRow, Optional ByVal SetRow As Boolean = True)
+        If Not Row Is Nothing Then
+            Dim Enumerator As IDictionaryEnumerator
+            Enumerator = m_Values.GetEnumerator
+
+            Do While Enumerator.MoveNext
+                Row.Item(Enumerator.Key) = CType(Enumerator.Value, ArrayList)(1)
+            Loop
+
+            ' The row must already carry an IntId column.
+            m_Unique = CLng(Row("IntId"))
+        End If
+
+        ' With SetRow True and a Nothing row, the bound row is cleared.
+        If SetRow Then m_Row = Row
+    End Sub
+
+    Public Sub CopyFrom(ByRef Row As DataRow)
+        m_Row = Row
+        Refresh()
+    End Sub
+
+    Public Function EncodePCH() As String
+        Dim Wert As String
+
+        Wert = CStr(GetV("skill_name"))
+        Wert = Wert & vbTab & "=" & vbTab
+        ' Packed id is 256 * skill_id + level, e.g. skill_id 3, level 2 gives 770. It stays unique
+        ' only while level is below 256.
+        Wert = Wert & CStr(256 * CLng(GetV("skill_id")) + CLng(GetV("level"))) & vbTab
+
+        EncodePCH = Wert
+    End Function
+
+    Public Function EncodePCH2() As String
+        Dim Local As String
+        Dim x As Long
+
+        ' Fields are space separated in a fixed order. Missing keys write 0, except abnormal_type,
+        ' which writes -1.
+        x = 256 * CLng(GetV("skill_id")) + CLng(GetV("level"))
+        Local = x & " "
+
+        Local = Local + CStr(IIf(Me.KeyExist("cast_range"), GetV("cast_range"), 0)) + " "
+
+        Local = Local + CStr(IIf(KeyExist("hp_consume"), GetV("hp_consume"), 0)) + " "
+        'Skill consumes 2 different types of MP ???
+        If KeyExist("mp_consume1") Then
+            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume1") + GetV("mp_consume2"), 0)) + " "
+        Else
+            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume2"), 0)) + " "
+        End If
+        ' IIf evaluates both branches, so the lookup runs even when the key is missing.
+        Local = Local + CStr(IIf(KeyExist("target_type"), sk_target_type.FindKeyByValue(GetV("target_type")), 0)) + " "
+        Local = Local + CStr(IIf(KeyExist("effect_point"), GetV("effect_point"), 0)) + " "
+        Local = Local + CStr(IIf(KeyExist("attribute"), sk_attribute.FindKeyByValue(GetV("attribute")), 0)) + " "
+        Local = Local + CStr(IIf(KeyExist("abnormal_type"), sk_abnormal_type.FindKeyByValue(GetV("abnormal_type")), -1)) + " "
+        Local = Local + CStr(IIf(KeyExist("abnormal_lv"), GetV("abnormal_lv"), 0)) + " "
+
+        Dim reuse_delay As Double = CDbl(IIf(KeyExist("reuse_delay"), GetV("reuse_delay"), 0))
+        Dim skill_hit_time As Double = CDbl(IIf(KeyExist("skill_hit_time"), GetV("skill_hit_time"), 0))
+        Dim skill_hit_cancel_time As Double = CDbl(IIf(KeyExist("skill_hit_cancel_time"), GetV("skill_hit_cancel_time"), 0))
+
+        ' Hit time is rounded up, and reuse is written net of it: reuse_delay 10 with hit time 1.5
+        ' gives 2 and 8.
+        Local = Local & CStr(CLng(Math.Ceiling(skill_hit_time))) & " "
+        Local = Local & CStr(CLng(reuse_delay - Math.Ceiling(skill_hit_time))) & " "
+
+        Local = Local + CStr(IIf(KeyExist("is_magic"), GetV("is_magic"), 0)) + " "
+
+        Local = Local & "-12345 "
+
+        Return Local
+    End Function
+
+
+
+
+
+    ''' <summary>
+    ''' Same position-ordered scan as Encode in clsSet. Keys starting with "comment" are written as
+    ''' their bare value.
+    ''' </summary>
+    Public Function Encode() As String
+        Dim pBegin As String = "skill_begin" + vbTab
+        Dim Index As Long
+
+        For Index = 1 To m_Values.Count()
+            Dim Enumerator As IDictionaryEnumerator = m_Values.GetEnumerator
+
+            Do While Enumerator.MoveNext
+                If CType(Enumerator.Value, ArrayList)(0) = Index Then
+                    If Left(CStr(Enumerator.Key), 7) = "comment" Then
+                        pBegin = pBegin + (CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                        Exit Do
+                    End If
+                    pBegin = pBegin + (Enumerator.Key & "=" & CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                    Exit Do
+                End If
+            Loop
+
+        Next Index
+
+        pBegin = pBegin + "skill_end"
+        Return pBegin.Replace(",", ".")
+    End Function
+
+    Public Function GetV(ByVal pKey As String)
+        pKey = pKey.ToLower
+
+        If m_Values.ContainsKey(pKey) Then
+            Return CType(m_Values.Item(pKey), ArrayList)(1)
+        End If
+    End Function
+    Public Function KeyExist(ByVal pKey As String)
+        pKey = pKey.ToLower
+        Return m_Values.ContainsKey(pKey)
+    End Function
+    Public Sub SetV(ByVal pKey As String, ByVal pValue As Object)
+        pKey = pKey.ToLower
+
+        If m_Values.ContainsKey(pKey) Then
+            CType(m_Values.Item(pKey), ArrayList)(1) = pValue
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' Unlike clsSet, IntId is not made read-only here.
+    ''' </summary>
+    Public Sub ApplyColumns(ByRef DC As DataColumnCollection, Optional ByVal DoAll As Boolean = True)
+        With DC
+            If DoAll Then
+                .Clear()
+                .Add("IntId", GetType(Long))
+                With .Item("IntId")
+                    .AutoIncrement = True
+                    .AutoIncrementSeed = 1
+                    .AutoIncrementStep = 1
+                    .ColumnMapping = MappingType.Hidden
+                End With
+            End If
+
+            Dim Index As Long
+            Dim Enumerator As IDictionaryEnumerator
+            For Index = 1 To m_Values.Count()
+                Enumerator = m_Values.GetEnumerator
+
+                Do While Enumerator.MoveNext
+                    If CType(Enumerator.Value, ArrayList)(0) = Index Then
+
+                        If Not DoAll Then
+                            If Not .Contains(CStr(Enumerator.Key)) Then
+                                .Add(CStr(Enumerator.Key), CType(Enumerator.Value, ArrayList)(1).GetType())
+                            Else
+                                Continue Do
+                            End If
+                        Else
+                            .Add(CStr(Enumerator.Key), CType(Enumerator.Value, ArrayList)(1).GetType())
+                        End If
+
+                        Exit Do 'single match
+                    End If
+                Loop
+            Next Index
+        End With
+    End Sub
+    ''' <summary>
+    ''' Every non-null column except IntId is written back as a property, converted to text by
+    ''' concatenation.
+    ''' </summary>
+    Public Sub Refresh()
+        Dim Col As DataColumn
+        For Each Col In m_Row.Table.Columns
+            If Not m_Row.IsNull(Col.ColumnName) Then
+                If Col.ColumnName <> "IntId" Then
+                    AddProperty(Col.ColumnName + "=" & m_Row.Item(Col.ColumnName))
+                End If
+            End If
+        Next
+    End Sub
+
+End Class
