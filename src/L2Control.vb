@@ -14,12 +14,14 @@ Module L2Control
     Public m_gMapY As Long = 0
 
     ''' <summary>
-    ''' ShowDialog blocks until the main form closes, so the program ends with it.
+    ''' Application.Run blocks until the main form closes, so the program ends with it. (Under Mono a
+    ''' main window shown by ShowDialog is modal, and no other top-level window, such as the progress
+    ''' window, can then be closed.)
     ''' </summary>
     Sub Main()
 
         MainForm = New frmMain
-        MainForm.ShowDialog()
+        Application.Run(MainForm)
     End Sub
     Sub ShowMap()
 

@@ -31,7 +31,7 @@ Public Class clsTelPos
     ''' the table overload, this appends without clearing.
     ''' </summary>
     Public Sub Parse(ByRef pBuffer As String)
-        Dim pList As ArrayList = L2Control.modString.SplitString(pBuffer, vbNewLine)
+        Dim pList As ArrayList = modString.SplitString(pBuffer, vbNewLine)
         m_Name = pList(0)
         pList.RemoveAt(0)
         Dim pStr As String
@@ -67,7 +67,7 @@ Public Class clsTelPos
     ''' a selected node lead back to this object.
     ''' </summary>
     Public Sub AddOnNode(ByRef Node As TreeNode)
-        Dim myNode As TreeNode = L2Control.modNodes.FindNode(Node.Nodes, "Teleport List")
+        Dim myNode As TreeNode = modNodes.FindNode(Node.Nodes, "Teleport List")
         If myNode Is Nothing Then myNode = Node.Nodes.Add("Teleport List")
         m_Node = myNode.Nodes.Add(m_Name)
         m_Node.Tag = Me
@@ -78,15 +78,15 @@ Public Class clsTelPos
     ''' </summary>
     Public Sub Write(ByRef SW As System.IO.StreamWriter)
         With SW
-            L2Control.modStream.AddTabs(SW, 1)
+            modStream.AddTabs(SW, 1)
             .Write("telposlist_begin " & m_Name & vbNewLine)
             Dim TX As clsTelPosLoc
             For Each TX In m_TelPosList
-                L2Control.modStream.AddTabs(SW, 2)
+                modStream.AddTabs(SW, 2)
                 TX.Write(SW)
                 .WriteLine()
             Next
-            L2Control.modStream.AddTabs(SW, 1)
+            modStream.AddTabs(SW, 1)
             .Write("telposlist_end" & vbNewLine)
             .WriteLine()
         End With

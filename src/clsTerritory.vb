@@ -44,18 +44,18 @@ Public Class clsTerritory
     ''' point (100, 200).
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
-        Dim pBlock As String = L2Control.modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
+        Dim pBlock As String = modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
         Dim Props() As String = Split(pBlock, vbTab)
 
         m_Name = Props(1)
         m_Range = Props(2)
 
-        Dim pList As ArrayList = L2Control.modRegex.SplitRegex(pBlock, "{.+?;.+?;.+?;.+?}")
+        Dim pList As ArrayList = modRegex.SplitRegex(pBlock, "{.+?;.+?;.+?;.+?}")
         m_RangePoints = New ctlTerritory
 
         Dim pStr As String
         For Each pStr In pList
-            Dim RangeList As ArrayList = L2Control.modRegex.GetNumbers(pStr)
+            Dim RangeList As ArrayList = modRegex.GetNumbers(pStr)
             Dim pX As Long = RangeList.Item(0)
             Dim pY As Long = RangeList.Item(1)
             m_RangePoints.AddPoint(pX, pY)

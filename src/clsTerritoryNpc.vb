@@ -16,7 +16,7 @@ Public Class clsTerritoryNpc
     End Sub
 
     Public Sub AddProperty(ByVal pStr As String)
-        L2Control.modValues.AddPropertyValue(m_Values, pStr)
+        modValues.AddPropertyValue(m_Values, pStr)
     End Sub
 
     ''' <summary>

@@ -10,7 +10,7 @@ Public Class clsVariables
     ''' Each line becomes one variable, kept as raw text.
     ''' </summary>
     Public Sub Parse(ByRef pBuffer As String)
-        m_Variables = L2Control.modString.SplitString(pBuffer, vbNewLine)
+        m_Variables = modString.SplitString(pBuffer, vbNewLine)
     End Sub
 
     ''' <summary>
@@ -37,7 +37,7 @@ Public Class clsVariables
     ''' its earlier Tag.
     ''' </summary>
     Public Sub AddOnNode(ByRef Node As TreeNode)
-        Dim myNode As TreeNode = L2Control.modNodes.FindNode(Node.Nodes, "Variables")
+        Dim myNode As TreeNode = modNodes.FindNode(Node.Nodes, "Variables")
         If myNode Is Nothing Then
             m_Node = Node.Nodes.Add("Variables")
             m_Node.Tag = Me
@@ -49,14 +49,14 @@ Public Class clsVariables
     ''' </summary>
     Public Sub Write(ByRef SW As System.IO.StreamWriter)
         With SW
-            L2Control.modStream.AddTabs(SW, 1)
+            modStream.AddTabs(SW, 1)
             SW.Write("variable_begin" & vbNewLine)
             Dim pStr As String
             For Each pStr In m_Variables
-                L2Control.modStream.AddTabs(SW, 2)
+                modStream.AddTabs(SW, 2)
                 SW.Write(pStr & vbNewLine)
             Next
-            L2Control.modStream.AddTabs(SW, 1)
+            modStream.AddTabs(SW, 1)
             SW.Write("variable_end" & vbNewLine)
             SW.WriteLine()
         End With

@@ -2,7 +2,7 @@ Option Strict On
 Imports System.Windows.Forms
 Public Class frmMixDrops
 	Inherits System.Windows.Forms.Form
-	Private WithEvents FilterCB As L2Control.clsCallBack = New L2Control.clsCallBack
+	Private WithEvents FilterCB As clsCallBack = New clsCallBack
 	Private m_DTAG As DataTable
 	Private m_DTA As DataTable
 	Private m_DTN As DataTable

@@ -46,4 +46,29 @@ Module modValues
     End Sub
 #End Region
 
+#Region " Skill Value Lists "
+    ''' <summary>
+    ''' Each list maps a numeric code, the key written into a PCH2 line, to the value name as
+    ''' skilldata.txt spells it. A code is the name's position in its list, from 0.
+    ''' </summary>
+    Public sk_target_type As New clsHash
+    Public sk_attribute As New clsHash
+    Public sk_abnormal_type As New clsHash
+
+    Public Sub InitSkillLists()
+        FillList(sk_target_type, New String() {"target", "self", "pet", "summon", "others", "enemy_only", "holything", "door_treasure", "item", "none"})
+        FillList(sk_attribute, New String() {"attr_none", "attr_fire", "attr_water", "attr_wind", "attr_earth", "attr_holy", "attr_unholy"})
+        FillList(sk_abnormal_type, New String() {"none", "pa_up", "pa_down", "pd_up", "pd_down", "ma_up", "ma_down", "md_up", "md_down", _
+            "speed_up", "speed_down", "attack_time_up", "attack_time_down", "casting_time_up", "casting_time_down", _
+            "hp_regen_up", "mp_regen_up", "poison", "bleeding", "stun", "sleep", "root", "silence", "paralyze"})
+    End Sub
+
+    Private Sub FillList(ByRef Arr As clsHash, ByVal pNames() As String)
+        Arr.Clear()
+        For i As Long = 0 To pNames.Length - 1
+            Arr.Add(i, pNames(i))
+        Next
+    End Sub
+#End Region
+
 End Module
