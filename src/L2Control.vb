@@ -23,8 +23,24 @@ Module L2Control
         MainForm = New frmMain
         Application.Run(MainForm)
     End Sub
+    ''' <summary>
+    ''' Opens the map window on npcpos.txt in the working folder, the script folder whose *_pch.txt
+    ''' files LoadMainFiles reads. Without that file it says so and opens nothing.
+    ''' </summary>
     Sub ShowMap()
-
+        Dim pFile As String = IO.Directory.GetCurrentDirectory & "\npcpos.txt"
+        If Not New FileInfo(pFile).Exists Then
+            MsgBox(Application.ProductName & " cant find npcpos.txt" & vbCrLf & _
+            "it has to be executed in \ServerDir\Script\ folder", MsgBoxStyle.Information, "Info")
+            Exit Sub
+        End If
+        Dim pF As New frmNpcPos
+        pF.MdiParent = MainForm
+        If pF.LoadFile(pFile) Then
+            pF.Show()
+        Else
+            pF.Close()
+        End If
     End Sub
 
     ''' <summary>

@@ -46,7 +46,13 @@ Public Class clsClass
 
         m_Node = Res.Nodes.Add(m_Name)
         m_Node.Tag = Me
+        AddMembersOnNode()
+    End Sub
 
+    ''' <summary>
+    ''' Adds the parameters, properties and handlers under this class's node.
+    ''' </summary>
+    Private Sub AddMembersOnNode()
         Dim Param As clsParameter
         For Each Param In m_Parameters
             Param.AddOnNode(m_Node)
@@ -72,6 +78,7 @@ Public Class clsClass
         Else
             m_Node = Tree.Nodes.Add(m_Name)
             m_Node.Tag = Me
+            AddMembersOnNode()
         End If
     End Sub
 

@@ -37,6 +37,8 @@ Public Class clsHandler
         ' Val reads only a leading number, so "123 x" gives "123" and a name that is not numeric
         ' gives "0".
         m_Name = CStr(Val(mVariables.Item(0)))
+        ' The comment after "//" on the name line, which Write puts back.
+        If InStr(mVariables.Item(0), "//") > 0 Then m_Comment = Mid(mVariables.Item(0), InStr(mVariables.Item(0), "//") + 2).Trim
         mVariables.RemoveAt(0)
 
         For Each mLine In mVariables

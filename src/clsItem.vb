@@ -67,9 +67,10 @@ Public Class clsItem
     End Sub
 
     ''' <summary>
-    ''' Every key needs a column of the same name in Row. Item(1) of each entry is the value.
+    ''' Every key needs a column of the same name in Row. Item(1) of each entry is the value. With
+    ''' SetRow False the item stays bound to the row it had.
     ''' </summary>
-    Public Sub CopyTo(ByRef Row As DataRow)
+    Public Sub CopyTo(ByRef Row As DataRow, Optional ByVal SetRow As Boolean = True)
 
         Dim [mE] As IDictionaryEnumerator = m_Values.GetEnumerator()
 
@@ -79,7 +80,7 @@ Public Class clsItem
 
         End While
 
-        m_Row = Row
+        If SetRow Then m_Row = Row
 
     End Sub
 

@@ -33,11 +33,12 @@ Public Class clsNpcMaker
         Return String.Join(";", tName)
     End Function
     Sub Parse(ByVal NpcLine As String)
-        ' The text must contain a CRLF; the first line is the header. Field 1 holds the names,
-        ' split on ";". Fields from 2 on are properties, and field 0 is not used. Example:
-        ' "h<tab>A;B<tab>k=1" gives names A and B and property k=1.
+        ' The text must contain a CRLF; the first line is the header, its fields separated by
+        ' spaces (LoadSplitData turns tabs into spaces). Field 1 holds the names, split on ";".
+        ' Fields from 2 on are properties, and field 0 is not used. Example: "h A;B k=1" gives
+        ' names A and B and property k=1.
         Dim Header As String = NpcLine.Substring(0, NpcLine.IndexOf(vbCrLf)).Trim
-        Dim HS() As String = Header.Split(vbTab)
+        Dim HS() As String = Header.Split(" "c)
         Dim HY() As String = HS(1).Split(";")
         Dim i As Long
         For i = 0 To HY.Length - 1

@@ -39,13 +39,13 @@ Public Class clsTerritory
     End Sub
 
     ''' <summary>
-    ''' The block needs at least three tab-separated fields: field 1 is the name and field 2 the
+    ''' The block needs at least three space-separated fields (LoadSplitData turns tabs into spaces): field 1 is the name and field 2 the
     ''' range. Each {a;b;c;d} group supplies only its first two numbers, so {100;200;-50;10} gives
     ''' point (100, 200).
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
         Dim pBlock As String = modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
-        Dim Props() As String = Split(pBlock, vbTab)
+        Dim Props() As String = Split(pBlock, " ")
 
         m_Name = Props(1)
         m_Range = Props(2)
@@ -74,8 +74,11 @@ Public Class clsTerritory
         Refresh()
     End Sub
 
+    ''' <summary>
+    ''' The territory as it was read: territory_begin, name, range and territory_end, tab-separated.
+    ''' </summary>
     Public Function Encode() As String
-        Stop
+        Return "territory_begin" & vbTab & m_Name & vbTab & m_Range & vbTab & "territory_end"
     End Function
 
     ''' <summary>

@@ -20,13 +20,14 @@ Public Class clsTerritoryNpc
     End Sub
 
     ''' <summary>
-    ''' Field 0 is skipped and field 1 is stored as Name. Every later field is passed on as a
-    ''' property string.
+    ''' Fields are separated by spaces, as LoadSplitData leaves them. Field 0 (npc_begin) and the
+    ''' last field (npc_end) are skipped and field 1 is stored as Name. Every field between is passed
+    ''' on as a property string.
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
-        Dim tmp() As String = NpcLine.Split(vbTab)
+        Dim tmp() As String = NpcLine.Split(" "c)
         AddProperty("Name=" & tmp(1))
-        For x As Long = 2 To tmp.Length - 1
+        For x As Long = 2 To tmp.Length - 2
             AddProperty(tmp(x))
         Next
     End Sub

@@ -149,6 +149,8 @@ Partial Public Class frmAI
             ' FileMode.Create overwrites an existing file. Encoding.Unicode writes UTF-16
             ' little-endian with a byte order mark.
             Write = New System.IO.StreamWriter(New System.IO.FileStream(.FileName, IO.FileMode.Create), System.Text.Encoding.Unicode)
+            ' The parsers split on CRLF, which WriteLine does not write everywhere (Mono: LF).
+            Write.NewLine = vbCrLf
             With Write
                 ' These header lines are written before any class, in this fixed order.
                 .WriteLine("SharedFactoryVersion 324")

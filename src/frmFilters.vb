@@ -212,6 +212,24 @@ Public Class frmFilters
         Me.Text = Me.Tag & " Count:" & m_DV.Count
     End Sub
 
+    ''' <summary>
+    ''' Sets every filter control back to empty, which clears the view's filter.
+    ''' </summary>
+    Private Sub cmdRemoveFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRemoveFilter.Click
+        For Each C As Control In Me.Controls
+            If TypeOf C Is CheckedListBox Then
+                For i As Integer = 0 To DirectCast(C, CheckedListBox).Items.Count - 1
+                    DirectCast(C, CheckedListBox).SetItemChecked(i, False)
+                Next
+            ElseIf TypeOf C Is CheckBox Then
+                DirectCast(C, CheckBox).CheckState = CheckState.Indeterminate
+            ElseIf TypeOf C Is TextBox Then
+                C.Text = ""
+            End If
+        Next
+        Call FilterData()
+    End Sub
+
     Private Sub frmFilters_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Me.Tag
     End Sub

@@ -42,7 +42,7 @@ Public Class frmGeodata
                 _height = _reader.ReadUInt32
                 _spawnz = _reader.ReadUInt32
                 Dim x As Integer = 0, y As Integer = 0
-                While _reader.PeekChar > -1
+                While _reader.BaseStream.Position < _reader.BaseStream.Length
                     ' Shows the remaining byte count in the title about every 50000 bytes, e.g. at
                     ' 150004 remaining.
                     If (_reader.BaseStream.Length - _reader.BaseStream.Position) Mod 50000 < 10 Then Me.Text = (_reader.BaseStream.Length - _reader.BaseStream.Position)

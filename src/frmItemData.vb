@@ -418,7 +418,7 @@ Public Class frmItemData
             pProg.PerformStep(0)
             pR = m_gItemData.NewRow
             pIt.ApplyColumns(m_gItemData.Columns, False)
-            pIt.CopyTo(pR)
+            pIt.CopyTo(pR, False)
             m_gItemData.Rows.Add(pR)
 
         Next

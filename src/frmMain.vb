@@ -129,6 +129,16 @@ Public Class frmMain
         End With
     End Sub
 
+    Private Sub mnuPreviewNpc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPreviewNpc.Click
+        Dim DV As New frmDataView
+        AddOwnedForm(DV)
+        With DV
+            .Text = "Npcs"
+            .LoadTable(m_DtNpc, True)
+            .Show()
+        End With
+    End Sub
+
     Private Sub mnuMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMap.Click
         ShowMap()
     End Sub

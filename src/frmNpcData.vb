@@ -486,6 +486,9 @@ Finished:
             If Not .FileName = "" Then
 
                 Me.Enabled = False
+                ' Encode writes the drop texts into each NPC's row; loading mode keeps the row
+                ' handlers from parsing them back into new, unbound drop objects.
+                Loading(True)
 
                 Dim pPPB As clsProg
                 Dim pWriter As System.IO.StreamWriter
@@ -512,6 +515,7 @@ Finished:
                 DoSave = True
 Finished:
                 pPPB.ProgEnd()
+                Loading(False)
                 Me.Enabled = True
             End If
         End With
@@ -842,7 +846,7 @@ Finished:
     End Sub
 #End Region
     Private Sub mnuNoDrops_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNoDrops.Click
-        ShowNoDrops()
+        ShowNoDropOld()
     End Sub
 
     Private Sub mnuDrops_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDrops.Click
@@ -940,6 +944,9 @@ Finished:
         pPPB.SetValue(0)
         pPPB.SetMax(m_NpcData.Count)
         pPPB.AllowCancel(False)
+        ' Refresh copies every value into the NPC's row; the row handlers would read the row back
+        ' half written.
+        Loading(True)
 
         For Each pN In m_NpcData
             pPPB.SetInfo("Refreshing NPC's")
@@ -947,6 +954,7 @@ Finished:
             pPPB.PerformStep()
             pN.Refresh()
         Next pN
+        Loading(False)
         pPPB.ProgEnd()
         Me.cmdRefresh.Enabled = False
 
@@ -1114,7 +1122,10 @@ Finished:
             For Each pRow In pRows
                 pNpcs.Add(GetNpc(CLng(pRow.Item("IntId"))))
             Next
+            ' The window they are dropped on encodes them, which writes into their rows here.
+            Loading(True)
             grdNpcData.DoDragDrop(pNpcs, DragDropEffects.Copy Or DragDropEffects.Link)
+            Loading(False)
         End If
     End Sub
     ''' <summary>
@@ -1212,6 +1223,9 @@ Finished:
             If Not .FileName = "" Then
 
                 Me.Enabled = False
+                ' Encode writes the drop texts into each NPC's row; loading mode keeps the row
+                ' handlers from parsing them back into new, unbound drop objects.
+                Loading(True)
 
                 Dim pPPB As clsProg
                 Dim pWriter As System.IO.StreamWriter
@@ -1239,6 +1253,7 @@ Finished:
                 DoSaveVisible = True
 Finished:
                 pPPB.ProgEnd()
+                Loading(False)
                 Me.Enabled = True
             End If
         End With
@@ -1323,10 +1338,10 @@ Finished:
                             For Each pN As clsNpcData In pTransactions
                                 If Not pN Is Nothing Then
                                     If e.Effect = DragDropEffects.Copy Then
-                                        If GetNpc(pN.GetUnique) Is Nothing Then
+                                        If GetNpcById(pN.GetId) Is Nothing Then
                                             ' The copy is rebuilt from the encoded text, so it
                                             ' shares no objects with the dragged NPC. An NPC whose
-                                            ' GetUnique already exists here is skipped.
+                                            ' id already exists here is skipped.
                                             Dim pCNN As New clsNpcData(pN.Encode)
                                             Me.m_NpcData.Add(pCNN)
                                             Dim pRowN As DataRow = DTNpc.NewRow
@@ -1366,6 +1381,10 @@ Finished:
 
     Private Sub mnuViewNDrops_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewNDrops.Click
         grdNpcData.DataSource = DTNpcNDropGroupItems
+    End Sub
+
+    Private Sub mnuViewSpoil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewSpoil.Click
+        grdNpcData.DataSource = DTNpcSpoilItems
     End Sub
 
 End Class

@@ -90,11 +90,13 @@ Public Class frmNpcPos
         Me.Enabled = False
         m_IsLoading = True
         LoadTerritory(Buffer, Progress)
+        LoadNpcMaker(Buffer, Progress)
 
         ' The progress is reset and sized to the territory count, one step per territory added to
         ' the tree.
         Progress.SetValue(0)
         Progress.SetMax(m_TerritoryData.Count)
+        GetTerritoryI.ApplyColumns(DTTErritory.Columns)
 
         For Each Territory As clsTerritory In m_TerritoryData
             Progress.SetInfo("Formating Territory's")
@@ -102,7 +104,13 @@ Public Class frmNpcPos
             Progress.PerformStep(0)
 
             Territory.AddOnNode(MainNode.Nodes)
+            Dim Row As DataRow = DTTErritory.NewRow
+            Territory.CopyTo(Row)
+            DTTErritory.Rows.Add(Row)
         Next
+        DTTErritory.AcceptChanges()
+        grdTerritory.DataSource = DTTErritory
+        LongestField(grdTerritory, True)
 
         Progress.ProgEnd()
 
@@ -121,13 +129,13 @@ Public Class frmNpcPos
         Return ReturnValue
     End Function
     Public Function GetView() As DataView
-
+        Return GetTable().DefaultView
     End Function
     Public Function GetTable() As DataTable
-
+        Return CType(GetGrid().DataSource, DataTable)
     End Function
     Public Function GetGrid() As DataGrid
-
+        Return grdTerritory
     End Function
     Private Function GetItemId() As Long
     End Function
@@ -180,7 +188,7 @@ Public Class frmNpcPos
 #Region "DataTable Control"
     Private WithEvents DTTErritory As New DataTable("Territory")
     Private WithEvents DTNpcMaker As New DataTable("NpcMaker")
-    Private Sub DTItems_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTNpcMaker.RowChanged
+    Private Sub DTItems_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowChanged
         If Not m_IsLoading Then
             Select Case e.Action
                 Case DataRowAction.Add
@@ -198,7 +206,7 @@ Public Class frmNpcPos
         End If
     End Sub
 
-    Private Sub DTItems_RowDeleting(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTNpcMaker.RowDeleting
+    Private Sub DTItems_RowDeleting(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowDeleting
         If Not (m_IsLoading) Then
             Select Case e.Action
                 Case DataRowAction.Delete
@@ -216,19 +224,45 @@ Public Class frmNpcPos
     End Sub
 
     Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
+        DoSave()
+    End Sub
 
+    Private m_pFilters As frmFilters = Nothing
+    ''' <summary>
+    ''' Toggles the filter window over the territory grid, as in the other windows.
+    ''' </summary>
+    Private Sub mnuFilters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilters.Click
+        If m_pFilters Is Nothing Then
+            m_pFilters = New frmFilters
+            m_pFilters.Tag = "Territory Filters"
+            m_pFilters.SetView(GetView)
+            Me.AddOwnedForm(m_pFilters)
+            m_pFilters.AddText("Name", "Name")
+            m_pFilters.Show()
+        Else
+            Me.RemoveOwnedForm(m_pFilters)
+            m_pFilters.Close()
+            m_pFilters = Nothing
+        End If
     End Sub
 
     Public Function LoadTerritory(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
         Return LoadSplitData("territory_begin", "npcmaker_end", m_TerritoryData, True, pBuffer, "Parsing Territory's", Progress, False)
     End Function
     Public Function LoadNpcMaker(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
-        Return LoadSplitData("npcmaker_begin", "npcmaker_end", m_NpcMakerData, True, pBuffer, "Parsing Npc Maker's", Progress, True)
+        Return LoadSplitData("npcmaker_begin", "npcmaker_end", m_NpcMakerData, True, pBuffer, "Parsing Npc Maker's", Progress, False)
     End Function
 
 
     Private Sub Tree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles Tree.AfterSelect
         Dim pTerritory As clsTerritory = e.Node.Tag
+        If pTerritory Is Nothing Then Exit Sub
+        ' The grid shows the npcs that the npcmaker naming this territory spawns.
+        Dim pNpcMaker As clsNpcMaker = GetNpcMaker(pTerritory.m_Name)
+        DTNpcMaker = New DataTable("NpcMaker")
+        If Not pNpcMaker Is Nothing Then pNpcMaker.CopyTo(DTNpcMaker)
+        grdTerritoryNpc.DataSource = DTNpcMaker
+        LongestField(grdTerritoryNpc, True)
     End Sub
 
     Private Sub frmNpcPos_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

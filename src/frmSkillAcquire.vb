@@ -278,6 +278,8 @@ SaveDone:
         pProg.SetInfo("Creating Global Item list")
         ' The shared list is rebuilt from every loaded skill, not from the filtered view.
         m_gItemData.Clear()
+        ' clsSkill.CopyTo reads the row's IntId, which the skills' own columns do not hold.
+        If Not m_gItemData.Columns.Contains("IntId") Then m_gItemData.Columns.Add("IntId", GetType(Long)).AutoIncrement = True
 
         For Each pSkill In m_SkillData
             pProg.PerformStep(0)
