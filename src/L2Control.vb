@@ -130,7 +130,10 @@ Module L2Control
             Return False
         End If
         'Loading
+        ' The lookups below leave a Sort on each default view, whose index would still point at the
+        ' columns cleared here.
         With m_DtNpc
+            .DefaultView.Sort = ""
             .Clear()
             .Columns.Clear()
             .Columns.Add("Id", GetType(Long))
@@ -138,12 +141,14 @@ Module L2Control
 
         End With
         With m_DtItem
+            .DefaultView.Sort = ""
             .Clear()
             .Columns.Clear()
             .Columns.Add("Id", GetType(Long))
             .Columns.Add("Item", GetType(String))
         End With
         With m_DtSkill
+            .DefaultView.Sort = ""
             .Clear()
             .Columns.Clear()
             .Columns.Add("Id", GetType(Long))

@@ -1194,11 +1194,11 @@ Finished:
         End With
     End Sub
     ''' <summary>
-    ''' True as soon as any loaded NPC reports IsEqual with pNpc.
+    ''' True as soon as a loaded NPC with the same id reports IsEqual with pNpc.
     ''' </summary>
     Function NpcExist(ByRef pNpc As clsNpcData) As Boolean
         For Each pN As clsNpcData In m_NpcData
-            If Not GetNpcById(pN.GetId) Is Nothing Then
+            If pN.GetId = pNpc.GetId Then
                 If pN.IsEqual(pNpc) Then
                     Return True
                 End If
@@ -1341,8 +1341,11 @@ Finished:
                                         If GetNpcById(pN.GetId) Is Nothing Then
                                             ' The copy is rebuilt from the encoded text, so it
                                             ' shares no objects with the dragged NPC. An NPC whose
-                                            ' id already exists here is skipped.
-                                            Dim pCNN As New clsNpcData(pN.Encode)
+                                            ' id already exists here is skipped. The text is read as
+                                            ' LoadFile reads a file.
+                                            Dim pCopy As New ArrayList
+                                            LoadSplitData("npc_begin", "npc_end", pCopy, True, pN.Encode)
+                                            Dim pCNN As clsNpcData = pCopy(0)
                                             Me.m_NpcData.Add(pCNN)
                                             Dim pRowN As DataRow = DTNpc.NewRow
                                             pCNN.CopyTo(pRowN, True)
