@@ -1263,6 +1263,9 @@ Finished:
     Private Sub grdNpcData_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles grdNpcData.DragOver
         Dim p As System.Drawing.Point = Me.grdNpcData.PointToClient(New System.Drawing.Point(e.X, e.Y))
         Dim hti As System.Windows.Forms.DataGrid.HitTestInfo = Me.grdNpcData.HitTest(p.X, p.Y)
+        ' Mono's X11 drag and drop passes no key state; it is then read from the mouse and Ctrl key.
+        Dim pKeyState As Integer = e.KeyState
+        If pKeyState = 0 AndAlso Control.MouseButtons = MouseButtons.Left Then pKeyState = If(Control.ModifierKeys = Keys.Control, 9, 1)
         If e.Data.GetDataPresent(GetType(ArrayList)) Then
             Dim pTransactions As ArrayList = CType(e.Data.GetData(GetType(ArrayList)), ArrayList)
             If pTransactions.Count > 0 Then
@@ -1272,7 +1275,7 @@ Finished:
                         ' KeyState 9 is the left button (1) plus Ctrl (8), and any other state
                         ' refuses the drop. While items hover, the row under the cursor is
                         ' selected, and the drop targets the selected rows.
-                        If e.KeyState = 9 Then
+                        If pKeyState = 9 Then
                             GridSelect(Me, Me.grdNpcData, False)
                             Me.grdNpcData.Select(hti.Row)
                             e.Effect = DragDropEffects.Copy
@@ -1280,7 +1283,7 @@ Finished:
                             e.Effect = DragDropEffects.None
                         End If
                     Case GetType(clsNpcData).ToString
-                        If e.KeyState = 9 Then
+                        If pKeyState = 9 Then
                             e.Effect = DragDropEffects.Copy
                         Else
                             e.Effect = DragDropEffects.None
