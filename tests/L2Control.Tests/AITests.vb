@@ -4,7 +4,7 @@
 Public Class AITests
     Private Function Open() As frmAI
         Dim f As New frmAI
-        Assert.True(f.LoadFile(IO.Path.Combine(NewScriptFolder(), "ai.obj")))
+        Assert.True(f.LoadFile(IO.Path.Combine(LoadScriptFolder(), "ai.obj")))
         Return f
     End Function
 
