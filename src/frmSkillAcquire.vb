@@ -17,7 +17,7 @@ Partial Public Class frmSkillAcquire
     Private Sub InitSecGroups()
         If Not m_pFilters Is Nothing Then
             With m_pFilters
-                .AddText("Item", "name")
+                .AddText("Item", "skill_name")
                 .AddCLB("Item Type", "item_type", 100, "")
                 .AddCLB("Armor Type", "armor_type", 100, "")
                 .AddCLB("Weapon Type", "weapon_type", 100, "")

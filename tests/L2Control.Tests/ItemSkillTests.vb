@@ -113,6 +113,10 @@ Public Class ItemSkillTests
             Assert.Equal("[s_power_strike12]", Assert.Single(GridTable(f.grd).Rows.Cast(Of DataRow))("skill_name"))
             f.ViewNode(pRoot)
             Assert.Single(GridTable(f.grd).Rows.Cast(Of DataRow))
+            f.ViewNode(pRoot.Nodes(0))
+            f.mnuFilters.PerformClick()
+            OwnedForm(Of frmFilters)(f).Controls.OfType(Of TextBox).First.Text = "mortal"
+            Assert.Equal("[s_mortal_blow11]", Assert.Single(f.GetViewRows)("skill_name"))
             f.mnuCreateGlobalItemList.PerformClick()
             Try
                 Assert.Equal(3, m_gItemData.Rows.Count)
