@@ -39,9 +39,9 @@ Public Class clsTerritory
     End Sub
 
     ''' <summary>
-    ''' The block needs at least three space-separated fields (LoadSplitData turns tabs into spaces): field 1 is the name and field 2 the
-    ''' range. Each {a;b;c;d} group supplies only its first two numbers, so {100;200;-50;10} gives
-    ''' point (100, 200).
+    ''' The block needs at least three space-separated fields (LoadSplitData turns tabs into
+    ''' spaces): field 1 is the name and field 2 the range. Each {a;b;c;d} group supplies only its
+    ''' first two numbers, so {100;200;-50;10} gives point (100, 200).
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
         Dim pBlock As String = modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
