@@ -5,17 +5,13 @@ Public Class AppTests
     <Fact>
     Public Sub StartLoadsTheNameListsAndKeepsSixDigitNpcIds()
         IO.Directory.SetCurrentDirectory(NewScriptFolder())
-        MainForm = New frmMain
-        Try
+        WithMainForm(Sub()
             MainForm.Show()
             Assert.StartsWith("LineageII Control - ver ", MainForm.Text)
             Assert.Equal(4, m_DtItem.Rows.Count)
             Assert.Equal("[orc]", GetNpcNameById(20002))
             Assert.Equal(57L, GetItemIdByName("[adena]"))
-        Finally
-            MainForm.Dispose()
-            MainForm = Nothing
-        End Try
+                     End Sub)
     End Sub
 
     <Fact>
@@ -29,8 +25,7 @@ Public Class AppTests
     <Fact>
     Public Sub GlobalMiscMenus()
         Dim pDir As String = LoadScriptFolder()
-        MainForm = New frmMain
-        Try
+        WithMainForm(Sub()
             IO.File.AppendAllText(IO.Path.Combine(pDir, "item_pch.txt"), "[bow]" & vbTab & "=" & vbTab & "14" & vbCrLf, Text.Encoding.Unicode)
             MainForm.mnuReinit.PerformClick()
             Assert.Equal("[bow]", GetItemNameById(14))
@@ -57,10 +52,7 @@ Public Class AppTests
             pFind.lstFields.SelectedItem = "Id"
             Assert.Equal("[bow]", pView.GetViewRows(0)("Item"))
             pView.Dispose()
-        Finally
-            MainForm.Dispose()
-            MainForm = Nothing
-        End Try
+                     End Sub)
     End Sub
 
     <Fact>

@@ -33,8 +33,7 @@ Public Class NpcDataTests
     <Fact>
     Public Sub LoadKeepsTheFirstOfARepeatedIdAndRelatesTheDrops()
         Dim pDir As String = LoadScriptFolder()
-        MainForm = New frmMain
-        Try
+        WithMainForm(Sub()
             Using f As frmNpcData = Open(pDir)
                 Assert.Equal(3, f.m_NpcData.Count)
                 Assert.Equal("Duplicate Npc:20001 : [gremlin]" & vbCrLf, MainForm.txtLog.Text)
@@ -45,10 +44,7 @@ Public Class NpcDataTests
                 Assert.Equal("[potion]", pRow.GetChildRows("Spoil Drops")(0)("Name"))
                 Assert.Single(pRow.GetChildRows("Additional Drops")(1).GetChildRows("Additional Drop Items"))
             End Using
-        Finally
-            MainForm.Dispose()
-            MainForm = Nothing
-        End Try
+                     End Sub)
     End Sub
 
     <Fact>
@@ -207,8 +203,7 @@ Public Class NpcDataTests
     <Fact>
     Public Sub DroppedItemsGoIntoDropGroupTwoOfTheSelectedNpcs()
         Dim pDir As String = LoadScriptFolder()
-        MainForm = New frmMain
-        Try
+        WithMainForm(Sub()
             Using pItems As New frmItemData, f As frmNpcData = Open(pDir)
                 pItems.LoadFile(IO.Path.Combine(pDir, "itemdata.txt"))
                 f.Show()
@@ -219,10 +214,7 @@ Public Class NpcDataTests
                 Assert.Contains("Monster: [guard] dont contains a valid drop group! skiping ...", MainForm.txtLog.Text)
                 Assert.Equal(1, GridTable(f.grdNpcData).Select("id = 20002")(0).GetChildRows("Additional Drops Details").Count(Function(r) r("Name") = "[potion]"))
             End Using
-        Finally
-            MainForm.Dispose()
-            MainForm = Nothing
-        End Try
+                     End Sub)
     End Sub
 
     <Fact>

@@ -55,8 +55,7 @@ Public Class NpcPosTests
     Public Sub MapOpensTheWorkingFoldersNpcposOrSaysItIsMissing()
         Dim pDir As String = NewScriptFolder()
         IO.Directory.SetCurrentDirectory(pDir)
-        MainForm = New frmMain
-        Try
+        WithMainForm(Sub()
             ShowMap()
             Dim pMap As frmNpcPos = Assert.Single(MainForm.MdiChildren.OfType(Of frmNpcPos))
             Assert.Equal(2, pMap.m_TerritoryData.Count)
@@ -79,10 +78,7 @@ Public Class NpcPosTests
             End Using
             Assert.True(pNoticed)
             Assert.Empty(MainForm.MdiChildren)
-        Finally
-            MainForm.Dispose()
-            MainForm = Nothing
-        End Try
+                     End Sub)
     End Sub
 
     <Fact>

@@ -84,6 +84,19 @@ Module modTestData
         Return pDir
     End Function
 
+    ''' <summary>
+    ''' Runs the test with a main window to log to, disposed of afterwards.
+    ''' </summary>
+    Sub WithMainForm(ByVal pTest As Action)
+        MainForm = New frmMain
+        Try
+            pTest()
+        Finally
+            MainForm.Dispose()
+            MainForm = Nothing
+        End Try
+    End Sub
+
     Function OwnedForm(Of F As Form)(ByVal pOwner As Form) As F
         For Each pForm As Form In pOwner.OwnedForms
             If TypeOf pForm Is F Then Return DirectCast(pForm, F)
