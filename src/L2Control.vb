@@ -309,4 +309,21 @@ CleanUp:
             Return "please execute app from \script\ folder"
         End If
     End Function
+    ''' <summary>
+    ''' The packed id of a skill name in skill_pch.txt, or 0 when the name is not listed.
+    ''' </summary>
+    Function GetSkillIdByName(ByVal Name As String) As Long
+        If m_DtSkill.Rows.Count > 0 Then
+            Dim pos As Long
+            Dim dv As DataView
+
+            dv = m_DtSkill.DefaultView
+            dv.Sort = "Skill"
+            pos = dv.Find(Name)
+            If pos >= 0 Then
+                Return dv(pos).Item("Id")
+            End If
+        End If
+        Return 0
+    End Function
 End Module

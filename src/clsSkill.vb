@@ -76,8 +76,13 @@ Public Class clsSkill
         Wert = CStr(GetV("skill_name"))
         Wert = Wert & vbTab & "=" & vbTab
         ' Packed id is 256 * skill_id + level, e.g. skill_id 3, level 2 gives 770. It stays unique
-        ' only while level is below 256.
-        Wert = Wert & CStr(256 * CLng(GetV("skill_id")) + CLng(GetV("level"))) & vbTab
+        ' only while level is below 256. A skill without skill_id, as in skillacquire.txt, takes the
+        ' id skill_pch.txt gives its name.
+        If KeyExist("skill_id") Then
+            Wert = Wert & CStr(256 * CLng(GetV("skill_id")) + CLng(GetV("level"))) & vbTab
+        Else
+            Wert = Wert & CStr(GetSkillIdByName(CStr(GetV("skill_name")))) & vbTab
+        End If
 
         EncodePCH = Wert
     End Function

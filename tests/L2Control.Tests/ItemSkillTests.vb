@@ -128,6 +128,15 @@ Public Class ItemSkillTests
     End Sub
 
     <Fact>
+    Public Sub SkillAcquirePchTakesTheIdsOfTheSkillNameList()
+        Using f As New frmSkillAcquire
+            f.LoadFile(IO.Path.Combine(LoadScriptFolder(), "skillacquire.txt"))
+            Assert.Equal(T("[s_power_strike11]", "=", "769", ""), DirectCast(f.m_SkillData(0), clsSkill).EncodePCH)
+            Assert.Equal(T("[s_mortal_blow11]", "=", "0", ""), DirectCast(f.m_SkillData(1), clsSkill).EncodePCH)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddPropertyValueKeepsNumbersTextAndEverythingAfterTheFirstEquals()
         Dim pValues As New clsHash
         AddPropertyValue(pValues, "Level=40")
