@@ -13,7 +13,7 @@ Public Class clsBuySell
         ' Empties the list first, so a table replaces the items; the string overload only appends.
         m_BuySellList.Clear()
         For Each r As DataRow In DT.Rows
-            Add(r)
+            If r.RowState <> DataRowState.Deleted Then Add(r)
         Next
     End Sub
 

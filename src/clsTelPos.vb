@@ -17,7 +17,7 @@ Public Class clsTelPos
         Dim DR As DataRow
         m_TelPosList.Clear()
         For Each DR In DT.Rows
-            Add(DR)
+            If DR.RowState <> DataRowState.Deleted Then Add(DR)
         Next
     End Sub
 

@@ -44,6 +44,8 @@ Public Class clsTerritory
     ''' first two numbers, so {100;200;-50;10} gives point (100, 200).
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
+        ' An empty line, as for a row added in the grid, leaves an empty territory for CopyFrom.
+        If NpcLine = "" Then Exit Sub
         Dim pBlock As String = modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
         Dim Props() As String = Split(pBlock, " ")
 
@@ -99,8 +101,12 @@ Public Class clsTerritory
         End With
     End Sub
 
+    ''' <summary>
+    ''' Takes Name and Range back from the bound row.
+    ''' </summary>
     Public Sub Refresh()
-        Stop
+        m_Name = m_Row.Item("Name") & ""
+        m_Range = m_Row.Item("Range") & ""
     End Sub
 
 #End Region

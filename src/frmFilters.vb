@@ -119,6 +119,8 @@ Public Class frmFilters
         Dim Item As String
         If m_DV.Table.Columns.Contains(pField) Then
             For Each DR In m_DV.Table.Rows
+                ' A row deleted in the grid stays in Rows until AcceptChanges, and cannot be read.
+                If DR.RowState = DataRowState.Deleted Then Continue For
                 If DR.IsNull(pField) = False Then
                     If pFormat.Length = 0 Then
                         Item = DR.Item(pField)

@@ -336,7 +336,10 @@ Public Class frmItemData
             Case DataRowAction.Change
                 pS = GetSet(CType(e.Row(0), Long))
                 If pS Is Nothing = False Then
+                    ' Refresh writes the _Item name columns, which would fire this handler again.
+                    m_IsLoading = True
                     pS.Refresh(Nothing)
+                    m_IsLoading = False
                 End If
         End Select
     End Sub

@@ -66,6 +66,23 @@ Public Class AITests
     End Sub
 
     <Fact>
+    Public Sub ListRowsDeletedInTheGridLeaveTheOtherRowsToSave()
+        Dim pFile As String = IO.Path.Combine(NewScriptFolder(), "saved.obj")
+        Using f As frmAI = Open()
+            Dim pProperties As TreeNode = f.Tree.Nodes(0).Nodes(1)
+            f.ViewNode(pProperties.Nodes(0).Nodes(0))
+            f.DT.Rows(0).Delete()
+            f.ViewNode(pProperties.Nodes(1).Nodes(0))
+            f.DT.Rows(0).Delete()
+            f.DT.Rows(1)("Adena") = 2500
+            Save(f, pFile)
+        End Using
+        Dim pSaved As String = IO.File.ReadAllText(pFile)
+        Assert.Contains("sell_list0" & vbCrLf & vbTab & vbTab & "{1;10}" & vbCrLf & vbTab & "buyselllist_end", pSaved)
+        Assert.Contains("gludio_tp" & vbCrLf & vbTab & vbTab & "{""Dion"";15670;142983;-2705;2500;0}" & vbCrLf & vbTab & "telposlist_end", pSaved)
+    End Sub
+
+    <Fact>
     Public Sub SavedFileLoadsBackTheSame()
         Dim pDir As String = NewScriptFolder()
         Dim pFirst As String = IO.Path.Combine(pDir, "first.obj"), pSecond As String = IO.Path.Combine(pDir, "second.obj")

@@ -35,6 +35,7 @@ Public Class ItemSkillTests
     Public Sub ItemFiltersFilterTheItemsGrid()
         Using f As New frmItemData
             f.LoadFile(IO.Path.Combine(LoadScriptFolder(), "itemdata.txt"))
+            GridTable(f.grdItems).Rows(0).Delete()
             f.mnuFilters.PerformClick()
             Dim pFilters As frmFilters = OwnedForm(Of frmFilters)(f)
             Dim pTypes As CheckedListBox = pFilters.Controls.OfType(Of CheckedListBox).First
@@ -65,7 +66,8 @@ Public Class ItemSkillTests
                 Assert.Contains("weight=1700", pSaved(0))
                 Assert.Equal(4, pSaved.Length)
                 Assert.StartsWith(T("item_begin", "etcitem", "14", "[bow]"), pSaved(3))
-                Assert.Contains("slot_legs=23", Lines(f.m_SetData)(0))
+                Assert.Equal(T("set_begin", "1", "slot_chest=23", "slot_legs=23", "set_skill=[s_set_light]", "set_end"), Lines(f.m_SetData)(0))
+                Assert.Equal("[leather_shirt]", GridTable(f.grdSets).Rows(0)("slot_legs_Item"))
                 f.grdItems.Select(0)
                 Assert.Same(f.m_ItemData(0), f.GetItem(GetSelectedRows(f, f.grdItems)(0)("IntId")))
             Finally

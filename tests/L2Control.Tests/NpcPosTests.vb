@@ -41,6 +41,18 @@ Public Class NpcPosTests
     End Sub
 
     <Fact>
+    Public Sub TerritoryRowsEditedAddedAndDeletedChangeWhatSaveWrites()
+        Using f As frmNpcPos = Open(NewScriptFolder())
+            Dim pGrid As DataTable = GridTable(f.grdTerritory)
+            pGrid.Rows(0)("Name") = "[gludio_02]"
+            pGrid.Rows(1).Delete()
+            pGrid.Rows.Add(Nothing, "[giran_01]", "{{1;2;3;4}}")
+            Assert.Equal(New String() {"[gludio_02]", "[giran_01]"}, f.m_TerritoryData.Cast(Of clsTerritory).Select(Function(t) t.m_Name).ToArray)
+            Assert.Equal("territory_begin" & vbTab & "[giran_01]" & vbTab & "{{1;2;3;4}}" & vbTab & "territory_end", DirectCast(f.m_TerritoryData(1), clsTerritory).Encode)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FiltersFilterTheTerritoryGrid()
         Using f As frmNpcPos = Open(NewScriptFolder())
             f.mnuFilters.PerformClick()
