@@ -320,17 +320,17 @@ Public Class clsNpcData
         If SetRow Then Me.m_Row = Row
     End Sub
     ''' <summary>
-    ''' Reads from the row already held in m_Row, not from the argument, so m_Row must be set. The
-    ''' argument becomes the held row only afterwards. Null cells and IntId are skipped.
+    ''' Binds the row and reads its values back. Null cells and IntId are skipped.
     ''' </summary>
     Sub CopyFrom(ByRef Row As DataRow)
+        Me.m_Row = Row
+        Me.m_Unique = Row("IntId")
         Dim aD As DataColumn
         For Each aD In Me.m_Row.Table.Columns
             If Not Me.m_Row.IsNull(aD.ColumnName) Then
                 If aD.ColumnName <> "IntId" Then Me.AddProperty(aD.ColumnName & "=" & Me.m_Row.Item(aD.ColumnName))
             End If
         Next
-        Me.m_Row = Row
         LoadDrops()
     End Sub
     Sub Refresh()

@@ -625,15 +625,31 @@ Finished:
         If IsLoading() Then
             Exit Sub
         End If
+        Dim pNpc As clsNpcData
         Select Case e.Action
             Case DataRowAction.Add
-                Dim pNpc As New clsNpcData("")
+                pNpc = New clsNpcData("")
                 pNpc.CopyFrom(e.Row)
                 m_NpcData.Add(pNpc)
             Case DataRowAction.Change
-                Dim pNpc As clsNpcData = GetNpc(CLng(e.Row.Item("IntId")))
+                pNpc = GetNpc(CLng(e.Row.Item("IntId")))
                 pNpc.CopyFrom(e.Row)
+            Case Else
+                Exit Sub
         End Select
+        ' CopyFrom parsed the drop lists anew, so the NPC's drop rows are replaced by rows of the new
+        ' drop objects, as LoadFile copies them.
+        Loading(True)
+        For Each pRel As DataRelation In New DataRelation() {relADID, relAD, relND, relSD}
+            For Each pDrop As DataRow In e.Row.GetChildRows(pRel)
+                pDrop.Table.Rows.Remove(pDrop)
+            Next
+        Next
+        pNpc.CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
+        pNpc.CopyADropGroupsTo(DTNpcADropGroups)
+        pNpc.CopyADropGroupItemsTo(DTNpcADropGroupItems)
+        pNpc.CopySpoilItemsTo(DTNpcSpoilItems)
+        Loading(False)
     End Sub
 
     ''' <summary>
@@ -912,15 +928,15 @@ Finished:
     End Sub
 
     Private Sub cmdClearRates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClearRates.Click
-        Me.numXP.Text = "0"
-        Me.numSP.Text = "0"
-        Me.numAdena.Text = "0"
-        Me.numDrops.Text = "0"
-        Me.numDropMin.Text = "0"
-        Me.numDropMax.Text = "0"
-        Me.numSpoil.Text = "0"
-        Me.numSpoilMin.Text = "0"
-        Me.numSpoilMax.Text = "0"
+        Me.numXP.Value = 0
+        Me.numSP.Value = 0
+        Me.numAdena.Value = 0
+        Me.numDrops.Value = 0
+        Me.numDropMin.Value = 0
+        Me.numDropMax.Value = 0
+        Me.numSpoil.Value = 0
+        Me.numSpoilMin.Value = 0
+        Me.numSpoilMax.Value = 0
 
     End Sub
 

@@ -25,6 +25,10 @@ Public Class NpcDataTests
         Return f
     End Function
 
+    Private Shared Function T(ByVal ParamArray pFields() As String) As String
+        Return String.Join(vbTab, pFields)
+    End Function
+
     Private Sub DropOn(ByVal f As frmNpcData, ByVal pObjects As ArrayList)
         Dim pArgs As New DragEventArgs(New DataObject(pObjects), 9, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
         GetType(frmNpcData).GetMethod("grdNpcData_DragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {f.grdNpcData, pArgs})
@@ -90,7 +94,8 @@ Public Class NpcDataTests
     Public Sub ApplyRatesChangesTheVisibleNpcsAndClearResetsTheBoxes()
         Using f As frmNpcData = Open(LoadScriptFolder())
             f.Show()
-            f.numXP.Value = 2 : f.numSP.Value = -2 : f.numAdena.Value = 2 : f.numDrops.Value = 2
+            ' XP is typed, as a user types it: Mono's box then keeps its Value when a Text is set.
+            f.numXP.Text = "2" : f.numSP.Value = -2 : f.numAdena.Value = 2 : f.numDrops.Value = 2
             f.numDropMin.Value = 2 : f.numDropMax.Value = 3 : f.numSpoil.Value = -2 : f.numSpoilMax.Value = 2
             f.cmdApply.PerformClick()
             Dim pLine As String = Encoded(f, "[gremlin]")
@@ -102,6 +107,34 @@ Public Class NpcDataTests
             f.cmdClearRates.PerformClick()
             Assert.Equal(0D, f.numXP.Value)
             Assert.Equal(0D, f.numSpoilMax.Value)
+            f.cmdApply.PerformClick()
+            Assert.Equal(pLine, Encoded(f, "[gremlin]"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedNpcRowGetsNewDropRowsThatTheRatesChange()
+        Using f As frmNpcData = Open(LoadScriptFolder())
+            f.Show()
+            Dim pRow As DataRow = GridTable(f.grdNpcData).Select("id = 20002")(0)
+            pRow("level") = 41
+            f.numDrops.Value = 2
+            f.cmdApply.PerformClick()
+            Assert.Contains("level=41", Encoded(f, "[orc]"))
+            Assert.Contains("{{{{[adena];10;20;100}};140};{{{[small_sword];1;1;60};{[leather_shirt];1;1;40}};10}}", Encoded(f, "[orc]"))
+            Assert.Equal(New Object() {140.0, 10.0}, pRow.GetChildRows("Additional Drops").Select(Function(r) r("Rate")).ToArray)
+            Assert.Equal(3, pRow.GetChildRows("Additional Drops Details").Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARowAddedToTheNpcGridBecomesAnNpc()
+        Using f As frmNpcData = Open(LoadScriptFolder())
+            Dim pRow As DataRow = GridTable(f.grdNpcData).NewRow
+            pRow("type") = "warrior" : pRow("id") = 20009 : pRow("name") = "[wolf]" : pRow("level") = 5
+            GridTable(f.grdNpcData).Rows.Add(pRow)
+            Assert.Equal(T("npc_begin", "warrior", "20009", "[wolf]", "level=5", "npc_end"), Encoded(f, "[wolf]"))
+            Assert.Same(Npc(f, "[wolf]"), f.GetNpc(pRow("IntId")))
         End Using
     End Sub
 
