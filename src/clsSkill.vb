@@ -10,7 +10,7 @@ Public Class clsSkill
     Private m_Unique As Long
 
     ''' <summary>
-    ''' Stays 0 until CopyTo is given a row.
+    ''' Stays 0 until CopyTo or CopyFrom is given a row.
     ''' </summary>
     Public Function GetUnique() As Long
         GetUnique = m_Unique
@@ -67,6 +67,7 @@ Public Class clsSkill
 
     Public Sub CopyFrom(ByRef Row As DataRow)
         m_Row = Row
+        m_Unique = CLng(Row("IntId"))
         Refresh()
     End Sub
 

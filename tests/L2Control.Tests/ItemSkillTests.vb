@@ -94,6 +94,19 @@ Public Class ItemSkillTests
     End Sub
 
     <Fact>
+    Public Sub ASkillRowAddedAndThenEditedKeepsTheEdit()
+        Using f As New frmSkill
+            Assert.True(f.LoadFile(IO.Path.Combine(LoadScriptFolder(), "skilldata.txt")))
+            Dim pSkills As DataTable = GridTable(f.grdSkill)
+            Dim pRow As DataRow = pSkills.NewRow
+            pRow("skill_name") = "[s_test11]" : pRow("skill_id") = 99 : pRow("level") = 3
+            pSkills.Rows.Add(pRow)
+            pRow("skill_id") = 98
+            Assert.Contains(vbTab & "skill_id=98" & vbTab, f.m_SkillData(2).Encode)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EncodePch2AddsBothMpCostsAndTakesHitTimeOffReuse()
         InitSkillLists()
         Dim pSkill As New clsSkill(" skill_name=[a] skill_id=16 level=2 mp_consume1=2 mp_consume2=8 skill_hit_time=1.5 reuse_delay=11 attribute=attr_fire target_type=self abnormal_type=pd_up is_magic=1 ")
