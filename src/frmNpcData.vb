@@ -725,6 +725,7 @@ Finished:
         Dim pGroup As clsDropGroup
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
+            If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
         End If
         Dim pDrop As clsDropItem
@@ -777,6 +778,7 @@ Finished:
         Dim pGroup As clsDropGroup
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
+            If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
         End If
         Dim pDrop As clsDropItem
@@ -823,6 +825,7 @@ Finished:
         Dim pGroup As clsDropGroup
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
+            If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
         End If
         Dim pDrop As clsDropItem

@@ -128,6 +128,23 @@ Public Class NpcDataTests
     End Sub
 
     <Fact>
+    Public Sub AnNpcWhoseIdIsEditedKeepsItsDropsUnderTheNewId()
+        Using f As frmNpcData = Open(LoadScriptFolder())
+            f.Show()
+            Dim pRow As DataRow = GridTable(f.grdNpcData).Select("id = 20001")(0)
+            pRow("id") = 20009
+            f.numDrops.Value = 2
+            f.cmdApply.PerformClick()
+            Dim pLine As String = Encoded(f, "[gremlin]")
+            Assert.StartsWith(T("npc_begin", "warrior", "20009", "[gremlin]"), pLine)
+            Assert.Contains("additional_make_multi_list={{{{[adena];3;7;100}};140};{{{[small_sword];1;1;100}};4}}", pLine)
+            Assert.Equal("[adena]", pRow.GetChildRows("Normal Drop Items")(0)("Name"))
+            Assert.Equal("[potion]", pRow.GetChildRows("Spoil Drops")(0)("Name"))
+            Assert.Equal(2, pRow.GetChildRows("Additional Drops Details").Length)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ARowAddedToTheNpcGridBecomesAnNpc()
         Using f As frmNpcData = Open(LoadScriptFolder())
             Dim pRow As DataRow = GridTable(f.grdNpcData).NewRow
