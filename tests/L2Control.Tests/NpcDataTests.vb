@@ -113,34 +113,26 @@ Public Class NpcDataTests
     End Sub
 
     <Fact>
-    Public Sub AnEditedNpcRowGetsNewDropRowsThatTheRatesChange()
+    Public Sub EditedNpcRowsGetNewDropRowsThatTheRatesChange()
         Using f As frmNpcData = Open(LoadScriptFolder())
             f.Show()
             Dim pRow As DataRow = GridTable(f.grdNpcData).Select("id = 20002")(0)
             pRow("level") = 41
+            ' An id edit first cascades into the drop rows, whose handlers then find no NPC.
+            Dim pIdRow As DataRow = GridTable(f.grdNpcData).Select("id = 20001")(0)
+            pIdRow("id") = 20009
             f.numDrops.Value = 2
             f.cmdApply.PerformClick()
             Assert.Contains("level=41", Encoded(f, "[orc]"))
             Assert.Contains("{{{{[adena];10;20;100}};140};{{{[small_sword];1;1;60};{[leather_shirt];1;1;40}};10}}", Encoded(f, "[orc]"))
             Assert.Equal(New Object() {140.0, 10.0}, pRow.GetChildRows("Additional Drops").Select(Function(r) r("Rate")).ToArray)
             Assert.Equal(3, pRow.GetChildRows("Additional Drops Details").Length)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AnNpcWhoseIdIsEditedKeepsItsDropsUnderTheNewId()
-        Using f As frmNpcData = Open(LoadScriptFolder())
-            f.Show()
-            Dim pRow As DataRow = GridTable(f.grdNpcData).Select("id = 20001")(0)
-            pRow("id") = 20009
-            f.numDrops.Value = 2
-            f.cmdApply.PerformClick()
             Dim pLine As String = Encoded(f, "[gremlin]")
             Assert.StartsWith(T("npc_begin", "warrior", "20009", "[gremlin]"), pLine)
             Assert.Contains("additional_make_multi_list={{{{[adena];3;7;100}};140};{{{[small_sword];1;1;100}};4}}", pLine)
-            Assert.Equal("[adena]", pRow.GetChildRows("Normal Drop Items")(0)("Name"))
-            Assert.Equal("[potion]", pRow.GetChildRows("Spoil Drops")(0)("Name"))
-            Assert.Equal(2, pRow.GetChildRows("Additional Drops Details").Length)
+            Assert.Equal("[adena]", pIdRow.GetChildRows("Normal Drop Items")(0)("Name"))
+            Assert.Equal("[potion]", pIdRow.GetChildRows("Spoil Drops")(0)("Name"))
+            Assert.Equal(2, pIdRow.GetChildRows("Additional Drops Details").Length)
         End Using
     End Sub
 
