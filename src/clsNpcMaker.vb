@@ -37,6 +37,8 @@ Public Class clsNpcMaker
         ' spaces (LoadSplitData turns tabs into spaces). Field 1 holds the names, split on ";".
         ' Fields from 2 on are properties, and field 0 is not used. Example: "h A;B k=1" gives
         ' names A and B and property k=1.
+        ' An empty line, as the constructor's default, leaves an empty maker.
+        If NpcLine = "" Then Exit Sub
         Dim Header As String = NpcLine.Substring(0, NpcLine.IndexOf(vbCrLf)).Trim
         Dim HS() As String = Header.Split(" "c)
         Dim HY() As String = HS(1).Split(";")

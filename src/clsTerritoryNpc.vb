@@ -25,6 +25,8 @@ Public Class clsTerritoryNpc
     ''' on as a property string.
     ''' </summary>
     Public Sub Parse(ByVal NpcLine As String)
+        ' An empty line, as the constructor's default, leaves an empty entry.
+        If NpcLine = "" Then Exit Sub
         Dim tmp() As String = NpcLine.Split(" "c)
         AddProperty("Name=" & tmp(1))
         For x As Long = 2 To tmp.Length - 2

@@ -691,6 +691,8 @@ Finished:
                     pGroup = pNpc.m_AdditionalDrops.FindGroup(CLng(e.Row.Item("GroupId")))
 
             End Select
+            ' A GroupId edited to one that no group has finds no group, and is passed over.
+            If pGroup Is Nothing Then Exit Sub
             pGroup.CopyFrom(e.Row)
             ' Marks the model as changed so the Refresh button becomes available.
             EnableRefresh()
@@ -727,6 +729,7 @@ Finished:
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
         Select Case e.Action
@@ -780,6 +783,7 @@ Finished:
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
         Select Case e.Action
@@ -803,6 +807,7 @@ Finished:
         Dim pNpc As clsNpcData = GetNpcById(CLng(e.Row.Item("MonsterId")))
         If Not pNpc Is Nothing Then
             Dim pGroup As clsDropGroup = CType(pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            If pGroup Is Nothing Then Exit Sub
             Dim pDrop As clsDropItem
 
             Select Case e.Action
@@ -827,6 +832,7 @@ Finished:
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
             pGroup = CType(pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
         Select Case e.Action
@@ -850,6 +856,7 @@ Finished:
         Dim pNpc As clsNpcData = GetNpcById(CLng(e.Row.Item("MonsterId")))
         If Not pNpc Is Nothing Then
             Dim pGroup As clsDropGroup = CType(pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            If pGroup Is Nothing Then Exit Sub
             Dim pDrop As clsDropItem
 
             Select Case e.Action
@@ -877,13 +884,13 @@ Finished:
         Else
             Dim pTable As New Data.DataTable("No Drops")
             For Each pCol As System.Data.DataColumn In L2Control.m_gItemData.Columns
-                pTable.Columns.Add(pCol.ColumnName, pCol.GetType)
+                pTable.Columns.Add(pCol.ColumnName, pCol.DataType)
             Next
             Dim papl As Long
-            For Each pRow As Data.DataRow In L2Control.m_gNpcData.Rows
+            For Each pRow As Data.DataRow In L2Control.m_gItemData.Rows
                 papl = FindInTable(Me.DTNpcADropGroupItems, "Name", pRow.Item("Name"))
                 If papl = -1 Then
-                    pTable.Rows.Add(pRow)
+                    pTable.Rows.Add(pRow.ItemArray)
                 End If
             Next
         End If

@@ -69,7 +69,7 @@ Public Class frmNpcPos
 #End Region
 #Region "Return Data"
     Public Function GetTerritoryI() As clsTerritory
-        ' Throws when no territories are loaded.
+        ' Throws when no territories are loaded, so LoadFile asks for the count first.
         Return m_TerritoryData(0)
     End Function
     Public Function GetNpcMakerI() As clsNpcMaker
@@ -96,7 +96,7 @@ Public Class frmNpcPos
         ' the tree.
         Progress.SetValue(0)
         Progress.SetMax(m_TerritoryData.Count)
-        GetTerritoryI.ApplyColumns(DTTErritory.Columns)
+        If m_TerritoryData.Count > 0 Then GetTerritoryI.ApplyColumns(DTTErritory.Columns)
 
         For Each Territory As clsTerritory In m_TerritoryData
             Progress.SetInfo("Formating Territory's")
@@ -247,7 +247,7 @@ Public Class frmNpcPos
     End Sub
 
     Public Function LoadTerritory(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
-        Return LoadSplitData("territory_begin", "npcmaker_end", m_TerritoryData, True, pBuffer, "Parsing Territory's", Progress, False)
+        Return LoadSplitData("territory_begin", "territory_end", m_TerritoryData, True, pBuffer, "Parsing Territory's", Progress, False)
     End Function
     Public Function LoadNpcMaker(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
         Return LoadSplitData("npcmaker_begin", "npcmaker_end", m_NpcMakerData, True, pBuffer, "Parsing Npc Maker's", Progress, False)

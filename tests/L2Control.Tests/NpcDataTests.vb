@@ -219,6 +219,19 @@ Public Class NpcDataTests
     End Sub
 
     <Fact>
+    Public Sub DropGroupIdsEditedToNoGroupArePassedOver()
+        Using f As frmNpcData = Open(LoadScriptFolder())
+            f.mnuViewADrops.PerformClick()
+            Dim pGroups As DataTable = GridTable(f.grdNpcData)
+            pGroups.Select("MonsterId = 20002 AND GroupId = 2")(0)("GroupId") = 7
+            pGroups.Rows.Add(New Object() {20003, "[guard]", 70, 1, 10})("GroupId") = 4
+            f.mnuViewNDrops.PerformClick()
+            GridTable(f.grdNpcData).Rows(0)("GroupId") = 5
+            Assert.Contains("{{{[small_sword];1;1;60};{[leather_shirt];1;1;40}};5}}", Encoded(f, "[orc]"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NoDropsListsItemsThatNoNpcDrops()
         Using f As frmNpcData = Open(LoadScriptFolder())
             f.mnuNoDrops.PerformClick()

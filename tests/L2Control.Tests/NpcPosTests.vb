@@ -17,6 +17,20 @@ Public Class NpcPosTests
             Assert.Equal("[gludio_01]", pGrid.Rows(0)("Name"))
             Assert.Equal("{{15000;142000;-2800;-2600};{16000;142000;-2800;-2600};{16000;143000;-2800;-2600}}", pGrid.Rows(1)("Range"))
         End Using
+
+        ' Territories in a row, before any maker, and a file of makers alone.
+        Dim pDir As String = NewScriptFolder()
+        WriteScript(pDir, "npcpos.txt", "territory_begin" & vbTab & "[a]" & vbTab & "{{1;2;0;0};{3;4;0;0}}" & vbTab & "territory_end",
+                    "territory_begin" & vbTab & "[b]" & vbTab & "{{5;6;0;0};{7;8;0;0}}" & vbTab & "territory_end",
+                    "npcmaker_begin" & vbTab & "[a]" & vbTab & "maximum_npc=1", vbTab & "npc_begin" & vbTab & "[orc]" & vbTab & "total=1" & vbTab & "npc_end", "npcmaker_end")
+        Using f As frmNpcPos = Open(pDir)
+            Assert.Equal(New String() {"[a]", "[b]"}, f.m_TerritoryData.Cast(Of clsTerritory).Select(Function(t) t.m_Name).ToArray)
+        End Using
+        WriteScript(pDir, "npcpos.txt", "npcmaker_begin" & vbTab & "[a]" & vbTab & "maximum_npc=1", vbTab & "npc_begin" & vbTab & "[orc]" & vbTab & "total=1" & vbTab & "npc_end", "npcmaker_end")
+        Using f As frmNpcPos = Open(pDir)
+            Assert.Empty(f.m_TerritoryData)
+            Assert.True(f.Enabled)
+        End Using
     End Sub
 
     <Fact>
@@ -111,5 +125,7 @@ Public Class NpcPosTests
         Dim pNpc As clsTerritoryNpc = Assert.Single(pMaker.m_Npc.Cast(Of clsTerritoryNpc))
         Assert.Equal("[wolf]", DirectCast(pNpc.m_Values("name"), ArrayList)(1))
         Assert.Equal(2, pNpc.m_Values.Count)
+        Assert.Empty(New clsNpcMaker().m_Npc)
+        Assert.Equal(0, New clsTerritoryNpc().m_Values.Count)
     End Sub
 End Class
