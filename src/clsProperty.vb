@@ -25,10 +25,13 @@ Public Class clsProperty
     Public Sub AddOnNode(ByRef Node As TreeNode)
         Dim ChiefNode As TreeNode = FindNode(Node.Nodes, "Properties")
 
-        ' A Properties node is created only when none exists yet under Node.
+        ' A Properties node is created only when none exists yet under Node; otherwise the lists
+        ' join the one there.
         If ChiefNode Is Nothing Then
             m_Node = Node.Nodes.Add("Properties")
             m_Node.Tag = Me
+        Else
+            m_Node = ChiefNode
         End If
 
         For Each Own As clsBuySell In m_BuySell

@@ -26,6 +26,17 @@ Public Class AITests
             Assert.Equal(New String() {"Parameters", "Handlers"}, Texts(pChild))
             Assert.Equal("2", pChild.Nodes(1).Nodes(0).Text)
         End Using
+
+        ' Two property blocks of one class share its Properties node.
+        Dim pFile As String = WriteScript(LoadScriptFolder(), "two.obj", "class a : (null)",
+            "property_define_begin", vbTab & "buyselllist_begin" & vbTab & "l1", vbTab & vbTab & "{57;0}", vbTab & "buyselllist_end", "property_define_end",
+            "property_define_begin", vbTab & "telposlist_begin" & vbTab & "t1", vbTab & vbTab & "{""Dion"";1;2;3;4;0}", vbTab & "telposlist_end", "property_define_end",
+            "class_end")
+        Using f As New frmAI
+            Assert.True(f.LoadFile(pFile))
+            Assert.Equal(New String() {"Properties"}, Texts(f.Tree.Nodes(0)))
+            Assert.Equal(New String() {"BuySell List", "Teleport List"}, Texts(f.Tree.Nodes(0).Nodes(0)))
+        End Using
     End Sub
 
     <Fact>
