@@ -285,7 +285,7 @@ CleanUp:
         End If
     End Function
     ''' <summary>
-    ''' The name must match the trimmed text read from item_pch.txt.
+    ''' The name must match the trimmed text read from item_pch.txt. Returns 0 when it is not listed.
     ''' </summary>
     Function GetItemIdByName(ByVal Name As String) As Long
         If m_DtItem.Rows.Count > 0 Then
@@ -303,10 +303,10 @@ CleanUp:
             If Not rv Is Nothing Then
                 Return rv.Item("Id")
             Else
-                Return "please execute app from \script\ folder"
+                Return 0
             End If
         Else
-            Return "please execute app from \script\ folder"
+            Return 0
         End If
     End Function
     ''' <summary>

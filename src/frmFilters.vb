@@ -149,8 +149,8 @@ Public Class frmFilters
     End Sub
     ''' <summary>
     ''' Joins conditions with AND, and the checked items of one list with OR, e.g. "(name LIKE
-    ''' '%orc%') AND (level = '1' OR level = '2' )". Single quotes in values are doubled. With no
-    ''' conditions the filter is cleared.
+    ''' '%orc%') AND (level = '1' OR level = '2' )". Single quotes in values are doubled, and typed
+    ''' text matches letter for letter. With no conditions the filter is cleared.
     ''' </summary>
     Private Sub FilterData()
         Dim C As Control
@@ -175,7 +175,7 @@ Public Class frmFilters
                     With calendar
                         If .Text <> "" Then
                             If sDEX <> "" Then sDEX = sDEX + " AND "
-                            sDEX = sDEX + "(" & C.Tag & " LIKE '%" & .Text.Replace("'", "''") & "%')"
+                            sDEX = sDEX + "(" & C.Tag & " LIKE '%" & LikeText(.Text) & "%')"
                         End If
                     End With
                 Case GetType(CheckedListBox).ToString

@@ -60,9 +60,10 @@ Partial Public Class frmTableFind
         DoUse()
     End Sub
     ''' <summary>
-    ''' This runs on every keystroke as well as on the button. In find style the lasting effect is
-    ''' the Sort set on the table's shared DefaultView, which every control bound to that view
-    ''' follows. With no field selected, the sort string is empty.
+    ''' This runs on every keystroke as well as on the button. In find style the table's shared
+    ''' DefaultView is sorted on the field, which every control bound to that view follows, and the
+    ''' owner's grid moves to the row found. With no field selected, or text that the field can't
+    ''' hold, nothing is found and this is only logged.
     ''' </summary>
     Sub DoUse()
         Select Case m_Style
@@ -73,8 +74,13 @@ Partial Public Class frmTableFind
 
                 Dim m_View As DataView
                 m_View = m_DT.DefaultView
-                m_View.Sort = CStr(lstFields.SelectedItem)
-                m_View.Find(txtText.Text)
+                Try
+                    m_View.Sort = CStr(lstFields.SelectedItem)
+                    Dim pPos As Integer = m_View.Find(txtText.Text)
+                    If pPos >= 0 Then Me.Owner.BindingContext(m_DT).Position = pPos
+                Catch
+                    Log("Find Error")
+                End Try
                 m_View = Nothing
 
         End Select
@@ -88,8 +94,13 @@ Partial Public Class frmTableFind
 
                 Dim m_View As DataView
                 m_View = m_DT.DefaultView
-                m_View.Sort = CStr(lstFields.SelectedItem)
-                m_View.Find(txtText.Text)
+                Try
+                    m_View.Sort = CStr(lstFields.SelectedItem)
+                    Dim pPos As Integer = m_View.Find(txtText.Text)
+                    If pPos >= 0 Then Me.Owner.BindingContext(m_DT).Position = pPos
+                Catch
+                    Log("Find Error")
+                End Try
                 m_View = Nothing
 
         End Select
@@ -109,13 +120,13 @@ Partial Public Class frmTableFind
                 If IsNumeric(txtText.Text) Then
                     m_Delegate.DoFilter(lstFields.SelectedItem & " = " & txtText.Text)
                 Else
-                    m_Delegate.DoFilter(lstFields.SelectedItem & " LIKE '%" & txtText.Text & "%'")
+                    m_Delegate.DoFilter(lstFields.SelectedItem & " LIKE '%" & LikeText(txtText.Text) & "%'")
                 End If
             Else
                 If IsNumeric(txtText.Text) Then
                     m_DT.DefaultView.RowFilter = lstFields.SelectedItem & " = " & txtText.Text
                 Else
-                    m_DT.DefaultView.RowFilter = lstFields.SelectedItem & " LIKE '%" & txtText.Text & "%'"
+                    m_DT.DefaultView.RowFilter = lstFields.SelectedItem & " LIKE '%" & LikeText(txtText.Text) & "%'"
                 End If
             End If
         Catch

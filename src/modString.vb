@@ -18,4 +18,11 @@ Module modString
         Next
         Return pWords
     End Function
+    ''' <summary>
+    ''' The text as a LIKE pattern reads it, letter for letter: quotes doubled and [ ] * % each in
+    ''' brackets, so "[orc's]" gives "[[]orc''s[]]".
+    ''' </summary>
+    Function LikeText(ByVal pStr As String) As String
+        Return Regex.Replace(pStr.Replace("'", "''"), "[\[\]*%]", "[$0]")
+    End Function
 End Module

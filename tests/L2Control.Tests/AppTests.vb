@@ -11,6 +11,7 @@ Public Class AppTests
             Assert.Equal(4, m_DtItem.Rows.Count)
             Assert.Equal("[orc]", GetNpcNameById(20002))
             Assert.Equal(57L, GetItemIdByName("[adena]"))
+            Assert.Equal(0L, GetItemIdByName("[bow]"))
                      End Sub)
     End Sub
 
@@ -51,6 +52,19 @@ Public Class AppTests
             pFind.txtText.Text = "14"
             pFind.lstFields.SelectedItem = "Id"
             Assert.Equal("[bow]", pView.GetViewRows(0)("Item"))
+            pView.Dispose()
+
+            ' The find style moves the owner's grid to the row found.
+            MainForm.mnuPreviewItem.PerformClick()
+            pView = OwnedForm(Of frmDataView)(MainForm)
+            Dim pItems As DataTable = GridTable(pView.Grid)
+            pFind = New frmTableFind
+            pView.AddOwnedForm(pFind)
+            pFind.LoadTable(pItems, frmTableFind.FormStyle.STYLE_FIND)
+            pFind.txtText.Text = "57"
+            Assert.EndsWith("Find Error" & vbCrLf, MainForm.txtLog.Text)
+            pFind.lstFields.SelectedItem = "Id"
+            Assert.Equal("[adena]", DirectCast(pView.BindingContext(pItems).Current, DataRowView)("Item"))
             pView.Dispose()
                      End Sub)
     End Sub
