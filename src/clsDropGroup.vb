@@ -74,7 +74,7 @@ Public Class clsDropGroup
     ''' <summary>
     ''' Scales every item rate by one factor so that the largest becomes pRate divided by the item
     ''' count. With 4 items, largest 20 and pRate 40, the factor is (40 / 4) / 20 = 0.5, so 20
-    ''' becomes 10.
+    ''' becomes 10. When no rate is above zero there is nothing to scale, and the rates stay.
     ''' </summary>
     Public Sub SetMaxRate(ByVal pRate As Double)
 
@@ -85,6 +85,7 @@ Public Class clsDropGroup
 
         mRateBefore = CalcSubRate()
         mMaxSubRate = GetMaxSubRate()
+        If mMaxSubRate = 0 Then Exit Sub
         mArti = (pRate / m_DropItems.Count) / mMaxSubRate
         MulSubRate(mArti)
         mRateAfter = CalcSubRate()

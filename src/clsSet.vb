@@ -180,9 +180,9 @@ Public Class clsSet
                 AddProperty(pCol.ColumnName + "=" & m_Row.Item(pCol.ColumnName))
 
                 If pCol.Table.Columns.Contains(pCol.ColumnName + "_Item") Then
-                    pCol.ReadOnly = False
+                    pCol.Table.Columns(pCol.ColumnName + "_Item").ReadOnly = False
                     m_Row.Item(pCol.ColumnName + "_Item") = GetItemNameById(CLng(m_Row.Item(pCol.ColumnName)))
-                    pCol.ReadOnly = True
+                    pCol.Table.Columns(pCol.ColumnName + "_Item").ReadOnly = True
                 End If
             End If
         Else

@@ -102,7 +102,7 @@ Public Class clsSkill
         Local = Local + CStr(IIf(KeyExist("hp_consume"), GetV("hp_consume"), 0)) + " "
         'Skill consumes 2 different types of MP ???
         If KeyExist("mp_consume1") Then
-            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume1") + GetV("mp_consume2"), 0)) + " "
+            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume1") + GetV("mp_consume2"), GetV("mp_consume1"))) + " "
         Else
             Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume2"), 0)) + " "
         End If

@@ -88,9 +88,9 @@ Public Class frmItemData
 
         pProgress.SetMax(m_ItemData.Count)
 
-        ' The first item sets up the item columns. This line expects at least one item block in
-        ' the buffer, since GetItemI returns Nothing when m_ItemData is empty.
-        GetItemI.ApplyColumns(DTItems.Columns, True)
+        ' The first item sets up the item columns. A file with no item block leaves DTItems
+        ' without columns or rows, as GetItemI then returns Nothing.
+        If Not GetItemI() Is Nothing Then GetItemI.ApplyColumns(DTItems.Columns, True)
 
         For Each pItem In m_ItemData
             pProgress.SetInfo("Formating Items's")
@@ -419,8 +419,8 @@ Public Class frmItemData
         Dim pR As DataRow
         For Each pIt In m_ItemData
             pProg.PerformStep(0)
-            pR = m_gItemData.NewRow
             pIt.ApplyColumns(m_gItemData.Columns, False)
+            pR = m_gItemData.NewRow
             pIt.CopyTo(pR, False)
             m_gItemData.Rows.Add(pR)
 

@@ -19,12 +19,12 @@ Public Class frmSkill
     End Sub
 
     ''' <summary>
-    ''' Requires at least one loaded skill; an empty list makes Item(0) throw.
+    ''' The first loaded skill, or Nothing when none is loaded.
     ''' </summary>
     Public Function GetSkillI() As clsSkill
         Dim pOK As clsSkill
 
-        pOK = m_SkillData.Item(0)
+        If m_SkillData.Count > 0 Then pOK = m_SkillData.Item(0)
         Return pOK
 
     End Function
@@ -64,7 +64,7 @@ Public Class frmSkill
         pObj = GetSkillI()
         ' The first skill is applied with True to set up the table columns; every later skill, the
         ' first included, is then applied with False before its row is copied.
-        pObj.ApplyColumns(Me.DTSkill.Columns, True)
+        If Not pObj Is Nothing Then pObj.ApplyColumns(Me.DTSkill.Columns, True)
 
         For Each pObj In Me.m_SkillData
             Prog.SetInfo("Formating Skill's")

@@ -94,7 +94,7 @@ Partial Public Class frmSkillAcquire
 
         ' The first skill builds the column set (True), and each skill then passes False before
         ' its row is copied.
-        GetSkillI.ApplyColumns(DT.Columns, True)
+        If Not GetSkillI() Is Nothing Then GetSkillI.ApplyColumns(DT.Columns, True)
 
         For Each pSkill In m_SkillData
             pProg.SetInfo("Formating Skills's")
@@ -283,8 +283,8 @@ SaveDone:
 
         For Each pSkill In m_SkillData
             pProg.PerformStep(0)
-            Dim Row As DataRow = m_gItemData.NewRow()
             pSkill.ApplyColumns(m_gItemData.Columns, False)
+            Dim Row As DataRow = m_gItemData.NewRow()
             pSkill.CopyTo(Row, True)
             m_gItemData.Rows.Add(Row)
         Next

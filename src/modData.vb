@@ -5,7 +5,7 @@ Module modData
 
 
     Function RemoveComments(ByVal pStr As String) As String
-        Return Regex.Replace(pStr, "/\*.+?\*/", "")
+        Return Regex.Replace(pStr, "/\*.*?\*/", "", RegexOptions.Singleline)
 
     End Function
 

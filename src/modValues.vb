@@ -15,7 +15,7 @@ Module modValues
 #Region " Property Value Adder "
     Public Sub AddPropertyValue(ByRef Arr As clsHash, ByVal pStr As String)
         If pStr = "" Then Exit Sub
-        Dim pL As String, pR
+        Dim pL As String, pR As Object = ""
         SplitPropertyString(pStr, pL, pR)
         pL = pL.Trim
         If Left(pStr, 2) = "/*" And Right(pStr, 2) = "*/" Then

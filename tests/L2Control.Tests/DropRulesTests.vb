@@ -81,6 +81,16 @@ Public Class DropRulesTests
     End Sub
 
     <Fact>
+    Public Sub SetMaxRateScalesTheLargestRateAndLeavesRatesOfZero()
+        Dim pGroup As clsDropGroup = New clsDrop("{{[adena];1;5;20};{[potion];2;3;10}}").GetDropGroup(1)
+        pGroup.SetMaxRate(20)
+        Assert.Equal(New Double() {10, 5}, pGroup.m_DropItems.Cast(Of clsDropItem).Select(Function(i) i.m_Rate).ToArray)
+        pGroup = New clsDrop("{{[adena];1;5;0}}").GetDropGroup(1)
+        pGroup.SetMaxRate(20)
+        Assert.Equal(0.0, DirectCast(pGroup.m_DropItems(0), clsDropItem).m_Rate)
+    End Sub
+
+    <Fact>
     Public Sub DecimalsReadAndWriteTheSameUnderACommaCulture()
         Dim pCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")

@@ -68,6 +68,8 @@ Public Class ItemSkillTests
                 Assert.StartsWith(T("item_begin", "etcitem", "14", "[bow]"), pSaved(3))
                 Assert.Equal(T("set_begin", "1", "slot_chest=23", "slot_legs=23", "set_skill=[s_set_light]", "set_end"), Lines(f.m_SetData)(0))
                 Assert.Equal("[leather_shirt]", GridTable(f.grdSets).Rows(0)("slot_legs_Item"))
+                DirectCast(f.m_SetData(0), clsSet).Refresh(GridTable(f.grdSets).Columns("slot_legs"))
+                Assert.False(GridTable(f.grdSets).Columns("slot_legs").ReadOnly)
                 f.grdItems.Select(0)
                 Assert.Same(f.m_ItemData(0), f.GetItem(GetSelectedRows(f, f.grdItems)(0)("IntId")))
             Finally
@@ -112,7 +114,7 @@ Public Class ItemSkillTests
         Dim pSkill As New clsSkill(" skill_name=[a] skill_id=16 level=2 mp_consume1=2 mp_consume2=8 skill_hit_time=1.5 reuse_delay=11 attribute=attr_fire target_type=self abnormal_type=pd_up is_magic=1 ")
         Assert.Equal("4098 0 0 10 1 0 1 3 0 2 9 1 -12345 ", pSkill.EncodePCH2)
         pSkill = New clsSkill(" skill_id=1 level=1 mp_consume1=5 reuse_delay=3 ")
-        Assert.Equal("257 0 0 0 0 0 0 -1 0 0 3 0 -12345 ", pSkill.EncodePCH2)
+        Assert.Equal("257 0 0 5 0 0 0 -1 0 0 3 0 -12345 ", pSkill.EncodePCH2)
     End Sub
 
     <Fact>
@@ -152,6 +154,24 @@ Public Class ItemSkillTests
     End Sub
 
     <Fact>
+    Public Sub FilesWithNoBlocksOfTheirKindOpenEmpty()
+        Dim pDir As String = LoadScriptFolder()
+        Using f As New frmItemData
+            Assert.True(f.LoadFile(WriteScript(pDir, "sets.txt", T("set_begin", "1", "slot_chest=23", "set_end"))))
+            Assert.Equal(0, GridTable(f.grdItems).Rows.Count)
+            Assert.Equal("[leather_shirt]", Assert.Single(GridTable(f.grdSets).Rows.Cast(Of DataRow))("slot_chest_Item"))
+        End Using
+        Using f As New frmSkill
+            Assert.True(f.LoadFile(WriteScript(pDir, "noskills.txt", "")))
+            Assert.True(f.Enabled)
+        End Using
+        Using f As New frmSkillAcquire
+            Assert.True(f.LoadFile(WriteScript(pDir, "noacquire.txt", "fighter_begin", "fighter_end")))
+            Assert.Equal(0, GridTable(f.grd).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddPropertyValueKeepsNumbersTextAndEverythingAfterTheFirstEquals()
         Dim pValues As New clsHash
         AddPropertyValue(pValues, "Level=40")
@@ -159,10 +179,12 @@ Public Class ItemSkillTests
         AddPropertyValue(pValues, "name=[orc]")
         AddPropertyValue(pValues, "cond=a=b")
         AddPropertyValue(pValues, "level=41")
+        AddPropertyValue(pValues, "flag")
         Assert.Equal(New Object() {1, 41L}, DirectCast(pValues("level"), ArrayList).ToArray)
         Assert.Equal(0.5, DirectCast(pValues("rate"), ArrayList)(1))
         Assert.Equal("[orc]", DirectCast(pValues("name"), ArrayList)(1))
         Assert.Equal("a=b", DirectCast(pValues("cond"), ArrayList)(1))
+        Assert.Equal("", DirectCast(pValues("flag"), ArrayList)(1))
     End Sub
 
     <Fact>
@@ -170,6 +192,7 @@ Public Class ItemSkillTests
         Dim pLine As String = FixDelimiters(T("item_begin", "etcitem", "57", "[adena]", "weight = 0", "slot={ none }", "/* note */", "item_end"))
         Assert.Equal("item_begin etcitem 57 [adena] weight=0 slot={none} item_end", pLine)
         Assert.Equal(New Object() {"weight=0", "slot={none}"}, GetProperties(pLine).ToArray)
+        Assert.Equal(" a=1 b=2", FixDelimiters("/**/ a=1 /* x" & vbCrLf & "y */ b=2"))
         Assert.Equal(New Object() {"57", "0"}, GetWords("{57;0}").ToArray)
         Assert.Equal(New Object() {"a", "", "b"}, SplitString("a  b", " ").ToArray)
     End Sub
