@@ -53,11 +53,12 @@ Public Class clsPic
     End Property
     ''' <summary>
     ''' The scroll area is the zoomed image size, rounded. A 1000 px image at zoom 1.5 gives 1500.
-    ''' Without an image, only the margin is set.
+    ''' Without an image, the margin is set and the scroll area is emptied.
     ''' </summary>
     Private Sub UpdateScaleFactor()
         If _image Is Nothing Then
             AutoScrollMargin = Size
+            AutoScrollMinSize = New Size(0, 0)
         Else
             AutoScrollMinSize = New Size( _
              CInt(_image.Width * _zoom + 0.5F), _
@@ -82,7 +83,7 @@ Public Class clsPic
 #Region "Overrides"
     ''' <summary>
     ''' Left empty so the background is not erased before every paint, which avoids flicker. OnPaint
-    ''' clears it only when there is no image.
+    ''' clears it in its double buffer.
     ''' </summary>
     Protected Overrides Sub OnPaintBackground(ByVal pevent As PaintEventArgs)
     End Sub
@@ -93,9 +94,11 @@ Public Class clsPic
         End If
         ' Translate prepends by default, so the offset gets multiplied by the zoom afterwards. A
         ' scroll of -300 at zoom 2 becomes -150 here and lands at -300 on screen.
+        e.Graphics.Clear(BackColor)
         Dim mat As New Matrix(_zoom, 0, 0, _zoom, 0, 0)
         mat.Translate(AutoScrollPosition.X / _zoom, AutoScrollPosition.Y / _zoom)
         e.Graphics.Transform = mat
+        mat.Dispose()
         e.Graphics.InterpolationMode = _interpolationMode
         e.Graphics.DrawImage(_image, New Rectangle(0, 0, _image.Width, _image.Height), _
          0, 0, _image.Width, _image.Height, GraphicsUnit.Pixel)

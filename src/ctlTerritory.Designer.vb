@@ -6,6 +6,8 @@ Partial Class ctlTerritory
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
             If Not (components Is Nothing) Then components.Dispose()
+            m_Brush.Dispose()
+            m_Pen.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub

@@ -11,8 +11,8 @@ Public Class frmGeodata
     End Sub
 
     ''' <summary>
-    ''' Reads the chosen file from start to end to count its block kinds, and returns True on every
-    ''' path.
+    ''' Reads the chosen file from start to end to count its block kinds. At a block it can't read
+    ''' it stops and returns False; otherwise it returns True.
     ''' </summary>
     Public Function LoadGeodata() As Boolean
         Dim _dlg As New OpenFileDialog, _path As String, _result As Boolean = True
@@ -42,7 +42,7 @@ Public Class frmGeodata
                 _height = _reader.ReadUInt32
                 _spawnz = _reader.ReadUInt32
                 Dim x As Integer = 0, y As Integer = 0
-                While _reader.BaseStream.Position < _reader.BaseStream.Length
+                While _result AndAlso _reader.BaseStream.Position < _reader.BaseStream.Length
                     ' Shows the remaining byte count in the title about every 50000 bytes, e.g. at
                     ' 150004 remaining.
                     If (_reader.BaseStream.Length - _reader.BaseStream.Position) Mod 50000 < 10 Then Me.Text = (_reader.BaseStream.Length - _reader.BaseStream.Position)
@@ -77,7 +77,11 @@ Public Class frmGeodata
                                 ' stops once the counts add up to at least _type.
                                 While _z < _type
                                     _value = _reader.ReadInt16
-                                    If _value > 10 Or _value = 0 Then System.Diagnostics.Debugger.Break()
+                                    If _value > 10 Or _value = 0 Then
+                                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
+                                        _result = False
+                                        Exit While
+                                    End If
                                     For i As Long = 1 To _value
                                         Dim _value2 As Integer
                                         _value2 = _reader.ReadInt16
@@ -85,10 +89,12 @@ Public Class frmGeodata
                                     _z = _z + _value
                                 End While
                             Else
-                                System.Diagnostics.Debugger.Break()
+                                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
+                                _result = False
                             End If
                     End Select
                 End While
+                _reader.Close()
                 _al.Sort()
                 _blocks = _blocks : _complex = _complex : _min = _min : _multilayer = _multilayer : _al = _al
 

@@ -147,11 +147,13 @@ Public Class frmMain
         Dim gf As New frmGeodata
         ' Opened modal with this form as owner, so the main window is blocked until it closes.
         gf.ShowDialog(Me)
+        gf.Dispose()
     End Sub
 
     Private Sub mnuServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuServer.Click
         Dim sc As New frmServerCached()
         sc.ShowDialog(Me)
+        sc.Dispose()
     End Sub
 
 
