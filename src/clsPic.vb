@@ -92,9 +92,9 @@ Public Class clsPic
             MyBase.OnPaintBackground(e)
             Return
         End If
+        e.Graphics.Clear(BackColor)
         ' Translate prepends by default, so the offset gets multiplied by the zoom afterwards. A
         ' scroll of -300 at zoom 2 becomes -150 here and lands at -300 on screen.
-        e.Graphics.Clear(BackColor)
         Dim mat As New Matrix(_zoom, 0, 0, _zoom, 0, 0)
         mat.Translate(AutoScrollPosition.X / _zoom, AutoScrollPosition.Y / _zoom)
         e.Graphics.Transform = mat

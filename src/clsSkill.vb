@@ -24,8 +24,9 @@ Public Class clsSkill
         Try
             AddPropertyValue(m_Values, pStr)
         Catch
-            ' A failing property is dropped after breaking into the debugger; parsing continues.
-            Debugger.Break()
+            ' A failing property is dropped, after a break where a debugger is attached; parsing
+            ' continues.
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
     End Sub
 
