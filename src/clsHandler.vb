@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 ''' <summary>
 ''' One script handler: its variables, its code lines and the tree node that shows it.
 ''' </summary>
@@ -20,11 +19,9 @@ Public Class clsHandler
 
     Public Sub Parse(ByRef pBuffer As String)
 
-        Dim mVariableBlock As String
         Dim mHandlerBlock As String
 
-        Dim mVariables As ArrayList
-        Dim mVariable As clsVariables
+        Dim mLines As ArrayList
 
         Dim mLine As String
 
@@ -32,16 +29,16 @@ Public Class clsHandler
         ' The variable block is taken out first, so only the name line and code lines remain.
         mHandlerBlock = modRegex.RemoveGroups(pBuffer, "variable_begin", "variable_end")
 
-        mVariables = modString.SplitString(mHandlerBlock, vbCrLf)
+        mLines = modString.SplitString(mHandlerBlock, vbCrLf)
 
         ' Val reads only a leading number, so "123 x" gives "123" and a name that is not numeric
         ' gives "0".
-        m_Name = CStr(Val(mVariables.Item(0)))
+        m_Name = CStr(Val(mLines.Item(0)))
         ' The comment after "//" on the name line, which Write puts back.
-        If InStr(mVariables.Item(0), "//") > 0 Then m_Comment = Mid(mVariables.Item(0), InStr(mVariables.Item(0), "//") + 2).Trim
-        mVariables.RemoveAt(0)
+        If InStr(mLines.Item(0), "//") > 0 Then m_Comment = Mid(mLines.Item(0), InStr(mLines.Item(0), "//") + 2).Trim
+        mLines.RemoveAt(0)
 
-        For Each mLine In mVariables
+        For Each mLine In mLines
 
             If mLine.Trim.Length > 0 Then
 

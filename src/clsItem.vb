@@ -15,9 +15,9 @@ Public Class clsItem
 
     End Function
 
-    Public Sub New(Optional ByVal NpcLine As String = "")
+    Public Sub New(Optional ByVal ItemLine As String = "")
 
-        Parse(NpcLine)
+        Parse(ItemLine)
 
     End Sub
 
@@ -27,30 +27,30 @@ Public Class clsItem
 
     End Sub
 
-    Public Sub Parse(ByVal NpcLine As String)
+    Public Sub Parse(ByVal ItemLine As String)
 
         Dim mProperty As String
         Dim mProperties As ArrayList
 
         Dim mSplit As ArrayList
 
-        mProperties = modData.GetProperties(NpcLine)
+        mProperties = modData.GetProperties(ItemLine)
 
-        mSplit = modData.RemoveEmptyProperties(modString.SplitString(modData.RemoveProperties(NpcLine, mProperties), " "))
+        mSplit = modData.RemoveEmptyProperties(modString.SplitString(modData.RemoveProperties(ItemLine, mProperties), " "))
 
         ' Without the properties the line must hold exactly type, id and name. Any other count is
         ' logged and the item is left without values.
         If mSplit.Count <> 3 Then
 
             LOG("Error: Line is not parsed correctly")
-            LOG("[" & NpcLine & "]")
+            LOG("[" & ItemLine & "]")
             LOG("Line skipped")
             LOG("")
             Exit Sub
 
         Else
 
-            'Else continue parse NPC
+            'Else continue parse item
 
         End If
 
@@ -94,7 +94,7 @@ Public Class clsItem
     Public Function EncodePCH() As String
 
         Dim mStr As String
-        mStr = CStr(GetV("name") & vbTab & "=" & vbTab)
+        mStr = GetV("name") & vbTab & "=" & vbTab
         ' A numeric id of 57 gives "1000057".
         mStr = mStr & "1" & Format(GetV("id"), "000000")
 

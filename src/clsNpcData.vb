@@ -25,11 +25,11 @@ Public Class clsNpcData
     Sub Parse(ByVal NpcLine As String)
         Dim tmp As String
         Dim Properties As ArrayList = modData.GetProperties(NpcLine)
-        Dim CData As String = modData.RemoveProperties(NpcLine, Properties)
-        Dim cDataS As ArrayList = modString.SplitString(CData, " ")
-        Dim cDataR As ArrayList = modData.RemoveEmptyProperties(cDataS)
+        Dim Remainder As String = modData.RemoveProperties(NpcLine, Properties)
+        Dim Words As ArrayList = modString.SplitString(Remainder, " ")
+        Dim Fields As ArrayList = modData.RemoveEmptyProperties(Words)
         'type
-        If Not cDataR.Count = 3 Then
+        If Not Fields.Count = 3 Then
             modLog.Log("Error: Line is not parsed correctly")
             modLog.Log("[" & NpcLine & "]")
             modLog.Log("Line skipped")
@@ -37,9 +37,9 @@ Public Class clsNpcData
             Exit Sub
         End If
         ' Added before the other properties so they come first in the output line.
-        AddProperty("type=" & cDataR.Item(0))
-        AddProperty("id=" & cDataR.Item(1))
-        AddProperty("name=" & cDataR.Item(2))
+        AddProperty("type=" & Fields.Item(0))
+        AddProperty("id=" & Fields.Item(1))
+        AddProperty("name=" & Fields.Item(2))
 
         For Each tmp In Properties
             AddProperty(tmp)
@@ -117,7 +117,7 @@ Public Class clsNpcData
     ''' value's runtime type.
     ''' </summary>
     Sub ApplyColumns(ByRef DC As DataColumnCollection, Optional ByVal DoAll As Boolean = True)
-        Dim HV As Long
+        Dim Position As Long
         With DC
             If DoAll Then
                 .Clear()
@@ -129,10 +129,10 @@ Public Class clsNpcData
                 End With
             End If
 
-            For HV = 1 To Me.m_Values.Count
+            For Position = 1 To Me.m_Values.Count
                 Dim k As IDictionaryEnumerator = Me.m_Values.GetEnumerator
                 While k.MoveNext()
-                    If CType(k.Value, ArrayList).Item(0) = HV Then
+                    If CType(k.Value, ArrayList).Item(0) = Position Then
                         If DoAll Then
                             .Add(k.Key, CType(k.Value, ArrayList).Item(1).GetType)
                             Exit While

@@ -16,8 +16,8 @@ Public Class clsNpcMaker
         ' Exact, case-sensitive match against one of the names split from the header.
         Return Me.m_Name.Contains(TerritoryName)
     End Function
-    Sub New(Optional ByVal NpcLine As String = "")
-        Parse(NpcLine)
+    Sub New(Optional ByVal MakerBlock As String = "")
+        Parse(MakerBlock)
     End Sub
     Sub AddProperty(ByVal pStr As String)
         modValues.AddPropertyValue(Me.m_Values, pStr)
@@ -32,39 +32,37 @@ Public Class clsNpcMaker
         ' Joins the names with ";" as Parse split them. No names gives an empty string.
         Return String.Join(";", tName)
     End Function
-    Sub Parse(ByVal NpcLine As String)
+    Sub Parse(ByVal MakerBlock As String)
         ' The text must contain a CRLF; the first line is the header, its fields separated by
         ' spaces (LoadSplitData turns tabs into spaces). Field 1 holds the names, split on ";".
         ' Fields from 2 on are properties, and field 0 is not used. Example: "h A;B k=1" gives
         ' names A and B and property k=1.
         ' An empty line, as the constructor's default, leaves an empty maker.
-        If NpcLine = "" Then Exit Sub
-        Dim Header As String = NpcLine.Substring(0, NpcLine.IndexOf(vbCrLf)).Trim
-        Dim HS() As String = Header.Split(" "c)
-        Dim HY() As String = HS(1).Split(";")
+        If MakerBlock = "" Then Exit Sub
+        Dim Header As String = MakerBlock.Substring(0, MakerBlock.IndexOf(vbCrLf)).Trim
+        Dim Fields() As String = Header.Split(" "c)
+        Dim Names() As String = Fields(1).Split(";")
         Dim i As Long
-        For i = 0 To HY.Length - 1
-            Me.m_Name.Add(HY(i))
+        For i = 0 To Names.Length - 1
+            Me.m_Name.Add(Names(i))
         Next
-        For i = 2 To HS.Length - 1
-            Me.AddProperty(HS(i))
+        For i = 2 To Fields.Length - 1
+            Me.AddProperty(Fields(i))
         Next
 
-        Dim Data As ArrayList = modRegex.SplitRegex(NpcLine, "npc_begin.+?npc_end")
+        Dim NpcBlocks As ArrayList = modRegex.SplitRegex(MakerBlock, "npc_begin.+?npc_end")
         Dim Npc As String
-        For Each Npc In Data
+        For Each Npc In NpcBlocks
             Me.m_Npc.Add(New clsTerritoryNpc(Npc))
         Next
     End Sub
     Sub CopyTo(ByRef DTable As DataTable)
         Dim aNpc As clsTerritoryNpc
         Dim aRow As DataRow
-        Dim aColumns As DataColumnCollection
         For Each aNpc In Me.m_Npc
-            aColumns = DTable.Columns
             ' Columns are only added, never cleared, so npcs with different keys share one table.
             ' Earlier rows stay DBNull in columns added later.
-            aNpc.ApplyColumns(aColumns, False)
+            aNpc.ApplyColumns(DTable.Columns, False)
             aRow = DTable.NewRow
             aNpc.CopyTo(aRow)
             DTable.Rows.Add(aRow)
@@ -78,7 +76,7 @@ Public Class clsNpcMaker
         Stop
     End Function
     Sub ApplyColumns(ByRef DC As DataColumnCollection, Optional ByVal DoAll As Boolean = True)
-        Dim HV As Long
+        Dim Position As Long
         With DC
             If DoAll Then
                 .Clear()
@@ -92,10 +90,10 @@ Public Class clsNpcMaker
                 End With
             End If
 
-            For HV = 1 To Me.m_Values.Count
+            For Position = 1 To Me.m_Values.Count
                 Dim k As IDictionaryEnumerator = Me.m_Values.GetEnumerator
                 While k.MoveNext()
-                    If CType(k.Value, ArrayList).Item(0) = HV Then
+                    If CType(k.Value, ArrayList).Item(0) = Position Then
                         If DoAll Then
                             .Add(k.Key, CType(k.Value, ArrayList).Item(1).GetType)
                             Exit While

@@ -1,26 +1,26 @@
 Public Class clsProg
-    Dim Bar As frmProgress
+    Dim m_Window As frmProgress
     Dim m_pParent As System.Windows.Forms.Form
     ''' <summary>
     ''' The owner is set before Show so the window stays with its parent.
     ''' </summary>
     Sub New(Optional ByRef pParent As System.Windows.Forms.Form = Nothing)
         Me.m_pParent = pParent
-        Me.Bar = New frmProgress
+        Me.m_Window = New frmProgress
         ParentEnabled()
-        Me.Bar.Show()
+        Me.m_Window.Show()
     End Sub
     Sub AllowCancel(ByVal pState As Boolean)
-        Me.Bar.cmdCancel.Enabled = pState
+        Me.m_Window.cmdCancel.Enabled = pState
     End Sub
     Sub SetMax(ByVal Max As Long)
-        Me.Bar.Bar.Maximum = Max
+        Me.m_Window.Bar.Maximum = Max
         ' DoEvents after each change lets the window repaint and take a Cancel click during long
         ' work.
         modApp.DoEvents()
     End Sub
     Sub SetValue(ByVal pNow As Long)
-        Me.Bar.Bar.Value = pNow
+        Me.m_Window.Bar.Value = pNow
         modApp.DoEvents()
     End Sub
     ''' <summary>
@@ -30,28 +30,28 @@ Public Class clsProg
     ''' </summary>
     Function PerformStep(Optional ByVal pStep As Long = 0) As Boolean
         If pStep = 0 Then
-            Me.Bar.Bar.PerformStep()
+            Me.m_Window.Bar.PerformStep()
         Else
-            Me.Bar.Bar.Value = pStep
+            Me.m_Window.Bar.Value = pStep
         End If
-        PerformStep = Me.Bar.Visible
+        PerformStep = Me.m_Window.Visible
         modApp.DoEvents()
     End Function
     Sub SetInfo(ByVal pStr As String)
-        Me.Bar.lblInfo.Text = pStr
+        Me.m_Window.lblInfo.Text = pStr
         modApp.DoEvents()
     End Sub
     Sub SetInfo2(ByVal pStr As String)
-        Me.Bar.lblInfo2.Text = pStr
+        Me.m_Window.lblInfo2.Text = pStr
         modApp.DoEvents()
     End Sub
     Sub ProgEnd()
-        Me.Bar.Close()
+        Me.m_Window.Close()
         modApp.DoEvents()
     End Sub
     Sub ParentEnabled()
         If Not Me.m_pParent Is Nothing Then
-            Me.m_pParent.AddOwnedForm(Me.Bar)
+            Me.m_pParent.AddOwnedForm(Me.m_Window)
             modApp.DoEvents()
         End If
     End Sub

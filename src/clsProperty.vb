@@ -23,23 +23,23 @@ Public Class clsProperty
 
 
     Public Sub AddOnNode(ByRef Node As TreeNode)
-        Dim ChiefNode As TreeNode = FindNode(Node.Nodes, "Properties")
+        Dim PropertiesNode As TreeNode = FindNode(Node.Nodes, "Properties")
 
         ' A Properties node is created only when none exists yet under Node; otherwise the lists
         ' join the one there.
-        If ChiefNode Is Nothing Then
+        If PropertiesNode Is Nothing Then
             m_Node = Node.Nodes.Add("Properties")
             m_Node.Tag = Me
         Else
-            m_Node = ChiefNode
+            m_Node = PropertiesNode
         End If
 
-        For Each Own As clsBuySell In m_BuySell
-            Own.AddOnNode(m_Node)
+        For Each BS As clsBuySell In m_BuySell
+            BS.AddOnNode(m_Node)
         Next
 
-        For Each Own As clsTelPos In m_TelPos
-            Own.AddOnNode(m_Node)
+        For Each TP As clsTelPos In m_TelPos
+            TP.AddOnNode(m_Node)
         Next
     End Sub
 
@@ -52,8 +52,8 @@ Public Class clsProperty
             For Each BS As clsBuySell In m_BuySell
                 BS.Write(SW)
             Next
-            For Each BS As clsTelPos In m_TelPos
-                BS.Write(SW)
+            For Each TP As clsTelPos In m_TelPos
+                TP.Write(SW)
             Next
             .Write("property_define_end" + vbCrLf)
             .WriteLine()

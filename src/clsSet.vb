@@ -15,21 +15,21 @@ Public Class clsSet
         GetUnique = CLng(m_Row.Item(0))
     End Function
 
-    Public Sub New(Optional ByVal NpcLine As String = "")
-        Parse(NpcLine)
+    Public Sub New(Optional ByVal SetLine As String = "")
+        Parse(SetLine)
     End Sub
 
     Public Sub AddProperty(ByVal pStr As String)
         AddPropertyValue(m_Values, pStr)
     End Sub
 
-    Public Sub Parse(ByVal NpcLine As String)
-        Dim Properties As ArrayList = GetProperties(NpcLine)
+    Public Sub Parse(ByVal SetLine As String)
+        Dim Properties As ArrayList = GetProperties(SetLine)
         ' The tab-split remainder left after removing key=value properties holds the set id as its
         ' first field.
-        Dim KeyValues As ArrayList = SplitString(RemoveProperties(NpcLine, Properties), vbTab)
+        Dim Rest As ArrayList = SplitString(RemoveProperties(SetLine, Properties), vbTab)
 
-        AddProperty("id=" & KeyValues(0))
+        AddProperty("id=" & Rest(0))
 
         For Each Str As String In Properties
             AddProperty(Str)
@@ -61,7 +61,7 @@ Public Class clsSet
     Public Function Encode() As String
         ' Values are written in position order 1 to Count, scanning the hash once per position.
         ' The id is written bare, without "id=".
-        Dim pBegin As String = "set_begin" + vbTab
+        Dim pLine As String = "set_begin" + vbTab
         Dim Index As Long
 
         For Index = 1 To m_Values.Count()
@@ -70,19 +70,19 @@ Public Class clsSet
             Do While Enumerator.MoveNext
                 If CType(Enumerator.Value, ArrayList)(0) = Index Then
                     If Enumerator.Key = "id" Then
-                        pBegin = pBegin + (CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                        pLine = pLine + (CType(Enumerator.Value, ArrayList)(1) & vbTab)
                         Exit Do
                     End If
-                    pBegin = pBegin + (Enumerator.Key & "=" & CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                    pLine = pLine + (Enumerator.Key & "=" & CType(Enumerator.Value, ArrayList)(1) & vbTab)
                     Exit Do
                 End If
             Loop
 
         Next Index
 
-        pBegin = pBegin + "set_end"
+        pLine = pLine + "set_end"
         ' Every comma in the line becomes a dot, including any inside text values.
-        Return pBegin.Replace(",", ".")
+        Return pLine.Replace(",", ".")
     End Function
 
     ''' <summary>

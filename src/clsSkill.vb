@@ -16,8 +16,8 @@ Public Class clsSkill
         GetUnique = m_Unique
     End Function
 
-    Public Sub New(Optional ByVal NpcLine As String = "")
-        Parse(NpcLine)
+    Public Sub New(Optional ByVal SkillLine As String = "")
+        Parse(SkillLine)
     End Sub
 
     Public Sub AddProperty(ByVal pStr As String)
@@ -30,15 +30,15 @@ Public Class clsSkill
         End Try
     End Sub
 
-    Public Sub Parse(ByVal NpcLine As String)
-        Dim Properties As ArrayList = GetProperties(NpcLine)
-        Dim KeyValues As ArrayList = RemoveEmptyProperties(SplitString(RemoveProperties(NpcLine, Properties), " "))
+    Public Sub Parse(ByVal SkillLine As String)
+        Dim Properties As ArrayList = GetProperties(SkillLine)
+        Dim Rest As ArrayList = RemoveEmptyProperties(SplitString(RemoveProperties(SkillLine, Properties), " "))
 
         ' Every space-separated token must be a key=value property. Any leftover text rejects the
         ' whole line and leaves the skill empty.
-        If KeyValues.Count <> 0 Then
+        If Rest.Count <> 0 Then
             Log("Error: Line is not parsed correctly")
-            Log("[" + NpcLine + "]")
+            Log("[" + SkillLine + "]")
             Log("Line skipped")
             Log("")
             Exit Sub
@@ -73,46 +73,46 @@ Public Class clsSkill
     End Sub
 
     Public Function EncodePCH() As String
-        Dim Wert As String
+        Dim pLine As String
 
-        Wert = CStr(GetV("skill_name"))
-        Wert = Wert & vbTab & "=" & vbTab
+        pLine = CStr(GetV("skill_name"))
+        pLine = pLine & vbTab & "=" & vbTab
         ' Packed id is 256 * skill_id + level, e.g. skill_id 3, level 2 gives 770. It stays unique
         ' only while level is below 256. A skill without skill_id, as in skillacquire.txt, takes the
         ' id skill_pch.txt gives its name.
         If KeyExist("skill_id") Then
-            Wert = Wert & CStr(256 * CLng(GetV("skill_id")) + CLng(GetV("level"))) & vbTab
+            pLine = pLine & CStr(256 * CLng(GetV("skill_id")) + CLng(GetV("level"))) & vbTab
         Else
-            Wert = Wert & CStr(GetSkillIdByName(CStr(GetV("skill_name")))) & vbTab
+            pLine = pLine & CStr(GetSkillIdByName(CStr(GetV("skill_name")))) & vbTab
         End If
 
-        EncodePCH = Wert
+        EncodePCH = pLine
     End Function
 
     Public Function EncodePCH2() As String
-        Dim Local As String
+        Dim pLine As String
         Dim x As Long
 
         ' Fields are space separated in a fixed order. Missing keys write 0, except abnormal_type,
         ' which writes -1.
         x = 256 * CLng(GetV("skill_id")) + CLng(GetV("level"))
-        Local = x & " "
+        pLine = x & " "
 
-        Local = Local + CStr(IIf(Me.KeyExist("cast_range"), GetV("cast_range"), 0)) + " "
+        pLine = pLine + CStr(IIf(Me.KeyExist("cast_range"), GetV("cast_range"), 0)) + " "
 
-        Local = Local + CStr(IIf(KeyExist("hp_consume"), GetV("hp_consume"), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("hp_consume"), GetV("hp_consume"), 0)) + " "
         'Skill consumes 2 different types of MP ???
         If KeyExist("mp_consume1") Then
-            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume1") + GetV("mp_consume2"), GetV("mp_consume1"))) + " "
+            pLine = pLine + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume1") + GetV("mp_consume2"), GetV("mp_consume1"))) + " "
         Else
-            Local = Local + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume2"), 0)) + " "
+            pLine = pLine + CStr(IIf(KeyExist("mp_consume2"), GetV("mp_consume2"), 0)) + " "
         End If
         ' IIf evaluates both branches, so the lookup runs even when the key is missing.
-        Local = Local + CStr(IIf(KeyExist("target_type"), sk_target_type.FindKeyByValue(GetV("target_type")), 0)) + " "
-        Local = Local + CStr(IIf(KeyExist("effect_point"), GetV("effect_point"), 0)) + " "
-        Local = Local + CStr(IIf(KeyExist("attribute"), sk_attribute.FindKeyByValue(GetV("attribute")), 0)) + " "
-        Local = Local + CStr(IIf(KeyExist("abnormal_type"), sk_abnormal_type.FindKeyByValue(GetV("abnormal_type")), -1)) + " "
-        Local = Local + CStr(IIf(KeyExist("abnormal_lv"), GetV("abnormal_lv"), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("target_type"), sk_target_type.FindKeyByValue(GetV("target_type")), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("effect_point"), GetV("effect_point"), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("attribute"), sk_attribute.FindKeyByValue(GetV("attribute")), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("abnormal_type"), sk_abnormal_type.FindKeyByValue(GetV("abnormal_type")), -1)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("abnormal_lv"), GetV("abnormal_lv"), 0)) + " "
 
         Dim reuse_delay As Double = CDbl(IIf(KeyExist("reuse_delay"), GetV("reuse_delay"), 0))
         Dim skill_hit_time As Double = CDbl(IIf(KeyExist("skill_hit_time"), GetV("skill_hit_time"), 0))
@@ -120,14 +120,14 @@ Public Class clsSkill
 
         ' Hit time is rounded up, and reuse is written net of it: reuse_delay 10 with hit time 1.5
         ' gives 2 and 8.
-        Local = Local & CStr(CLng(Math.Ceiling(skill_hit_time))) & " "
-        Local = Local & CStr(CLng(reuse_delay - Math.Ceiling(skill_hit_time))) & " "
+        pLine = pLine & CStr(CLng(Math.Ceiling(skill_hit_time))) & " "
+        pLine = pLine & CStr(CLng(reuse_delay - Math.Ceiling(skill_hit_time))) & " "
 
-        Local = Local + CStr(IIf(KeyExist("is_magic"), GetV("is_magic"), 0)) + " "
+        pLine = pLine + CStr(IIf(KeyExist("is_magic"), GetV("is_magic"), 0)) + " "
 
-        Local = Local & "-12345 "
+        pLine = pLine & "-12345 "
 
-        Return Local
+        Return pLine
     End Function
 
 
@@ -139,7 +139,7 @@ Public Class clsSkill
     ''' their bare value.
     ''' </summary>
     Public Function Encode() As String
-        Dim pBegin As String = "skill_begin" + vbTab
+        Dim pLine As String = "skill_begin" + vbTab
         Dim Index As Long
 
         For Index = 1 To m_Values.Count()
@@ -148,18 +148,18 @@ Public Class clsSkill
             Do While Enumerator.MoveNext
                 If CType(Enumerator.Value, ArrayList)(0) = Index Then
                     If Left(CStr(Enumerator.Key), 7) = "comment" Then
-                        pBegin = pBegin + (CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                        pLine = pLine + (CType(Enumerator.Value, ArrayList)(1) & vbTab)
                         Exit Do
                     End If
-                    pBegin = pBegin + (Enumerator.Key & "=" & CType(Enumerator.Value, ArrayList)(1) & vbTab)
+                    pLine = pLine + (Enumerator.Key & "=" & CType(Enumerator.Value, ArrayList)(1) & vbTab)
                     Exit Do
                 End If
             Loop
 
         Next Index
 
-        pBegin = pBegin + "skill_end"
-        Return pBegin.Replace(",", ".")
+        pLine = pLine + "skill_end"
+        Return pLine.Replace(",", ".")
     End Function
 
     Public Function GetV(ByVal pKey As String)

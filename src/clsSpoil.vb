@@ -35,7 +35,7 @@ Public Class clsSpoil
 
     End Sub
 
-    Public ReadOnly Property Get_spoils As Collection
+    Public ReadOnly Property Spoils As Collection
         Get
             Return m_Spoils
         End Get

@@ -55,9 +55,9 @@ Public Class clsTelPos
             .Add("Adena").DefaultValue = "100"
             .Add("--").DefaultValue = "0"
         End With
-        Dim UI As clsTelPosLoc
-        For Each UI In m_TelPosList
-            UI.CopyTo(DT)
+        Dim TP As clsTelPosLoc
+        For Each TP In m_TelPosList
+            TP.CopyTo(DT)
         Next
         DT.AcceptChanges()
     End Sub
@@ -80,10 +80,10 @@ Public Class clsTelPos
         With SW
             modStream.AddTabs(SW, 1)
             .Write("telposlist_begin " & m_Name & vbNewLine)
-            Dim TX As clsTelPosLoc
-            For Each TX In m_TelPosList
+            Dim TP As clsTelPosLoc
+            For Each TP In m_TelPosList
                 modStream.AddTabs(SW, 2)
-                TX.Write(SW)
+                TP.Write(SW)
                 .WriteLine()
             Next
             modStream.AddTabs(SW, 1)

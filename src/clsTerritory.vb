@@ -30,12 +30,11 @@ Public Class clsTerritory
     ''' CopyFrom has stored a row.
     ''' </summary>
     Public Function GetUnique() As Long
-        Dim Id As Long = m_Row.Item(0)
-        Return Id
+        Return m_Row.Item(0)
     End Function
 #Region "File Functions"
-    Public Sub New(Optional ByVal NpcLine As String = "")
-        Parse(NpcLine)
+    Public Sub New(Optional ByVal TerritoryLine As String = "")
+        Parse(TerritoryLine)
     End Sub
 
     ''' <summary>
@@ -43,10 +42,10 @@ Public Class clsTerritory
     ''' spaces): field 1 is the name and field 2 the range. Each {a;b;c;d} group supplies only its
     ''' first two numbers, so {100;200;-50;10} gives point (100, 200).
     ''' </summary>
-    Public Sub Parse(ByVal NpcLine As String)
+    Public Sub Parse(ByVal TerritoryLine As String)
         ' An empty line, as for a row added in the grid, leaves an empty territory for CopyFrom.
-        If NpcLine = "" Then Exit Sub
-        Dim pBlock As String = modRegex.GetBlock(NpcLine, "territory_begin", "territory_end")
+        If TerritoryLine = "" Then Exit Sub
+        Dim pBlock As String = modRegex.GetBlock(TerritoryLine, "territory_begin", "territory_end")
         Dim Props() As String = Split(pBlock, " ")
 
         m_Name = Props(1)

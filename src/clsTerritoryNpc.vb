@@ -6,8 +6,7 @@ Public Class clsTerritoryNpc
     Private m_Row As DataRow
 
     Public Function GetUnique() As Long
-        Dim Id As Long = m_Row.Item(0)
-        Return Id
+        Return m_Row.Item(0)
     End Function
 
 #Region "File Functions"
@@ -27,10 +26,10 @@ Public Class clsTerritoryNpc
     Public Sub Parse(ByVal NpcLine As String)
         ' An empty line, as the constructor's default, leaves an empty entry.
         If NpcLine = "" Then Exit Sub
-        Dim tmp() As String = NpcLine.Split(" "c)
-        AddProperty("Name=" & tmp(1))
-        For x As Long = 2 To tmp.Length - 2
-            AddProperty(tmp(x))
+        Dim Fields() As String = NpcLine.Split(" "c)
+        AddProperty("Name=" & Fields(1))
+        For x As Long = 2 To Fields.Length - 2
+            AddProperty(Fields(x))
         Next
     End Sub
 

@@ -16,10 +16,10 @@ Module modDataTable
                 End With
             End If
 
-            For HV As Long = 1 To pValues.Count
+            For Position As Long = 1 To pValues.Count
                 Dim k As IDictionaryEnumerator = pValues.GetEnumerator
                 While k.MoveNext()
-                    If CType(k.Value, ArrayList).Item(0) = HV Then
+                    If CType(k.Value, ArrayList).Item(0) = Position Then
                         If DoAll OrElse Not .Contains(k.Key) Then .Add(k.Key, CType(k.Value, ArrayList).Item(1).GetType)
                         Exit While
                     End If
