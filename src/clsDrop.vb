@@ -23,7 +23,7 @@ Public Class clsDrop
     ''' <summary>
     ''' Returns the first group with that id, or Nothing.
     ''' </summary>
-    Public Function GetDropGroup(ByVal Id As Long)
+    Public Function GetDropGroup(ByVal Id As Long) As clsDropGroup
         Dim Grp As clsDropGroup
         For Each Grp In m_Groups
             If Grp.m_Id = Id Then

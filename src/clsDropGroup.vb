@@ -78,17 +78,13 @@ Public Class clsDropGroup
     ''' </summary>
     Public Sub SetMaxRate(ByVal pRate As Double)
 
-        Dim mRateBefore As Double
-        Dim mRateAfter As Double
         Dim mMaxSubRate As Double
-        Dim mArti As Double
+        Dim mFactor As Double
 
-        mRateBefore = CalcSubRate()
         mMaxSubRate = GetMaxSubRate()
         If mMaxSubRate = 0 Then Exit Sub
-        mArti = (pRate / m_DropItems.Count) / mMaxSubRate
-        MulSubRate(mArti)
-        mRateAfter = CalcSubRate()
+        mFactor = (pRate / m_DropItems.Count) / mMaxSubRate
+        MulSubRate(mFactor)
 
     End Sub
 
@@ -153,9 +149,7 @@ Public Class clsDropGroup
     Public Sub MulSubRate(ByVal Ammount As Double)
 
         Dim li As clsDropItem
-        Dim mSubRate As Double
 
-        mSubRate = 0
         For Each li In m_DropItems
 
             li.m_Rate = li.m_Rate * Ammount
@@ -355,11 +349,9 @@ Public Class clsDropGroup
     ''' </summary>
     Public Sub CopyTo(ByRef DT As DataTable)
 
-        Dim mRow As DataRow = m_Row
         m_Row = DT.NewRow()
         DT.Rows.Add(m_Row)
         CopyTo(m_Row)
-        mRow = Nothing
 
     End Sub
 
@@ -381,7 +373,7 @@ Public Class clsDropGroup
             .Table.Columns("Level").ReadOnly = True
 
             .Item("GroupId") = m_Id
-            .Item("Rate") = (m_GroupRate)
+            .Item("Rate") = m_GroupRate
 
         End With
 

@@ -133,11 +133,7 @@ Public Class clsDropItem
     ''' </summary>
     Public Function Encode() As String
 
-        Dim mStr As String
-
-        mStr = "{" & CStr(m_Name) & ";" & CStr(m_Min) & ";" & CStr(m_Max) & ";" & CStr(m_Rate) & "}"
-
-        Encode = mStr
+        Encode = "{" & m_Name & ";" & m_Min & ";" & m_Max & ";" & m_Rate & "}"
 
     End Function
 
@@ -312,12 +308,9 @@ Public Class clsDropItem
 
     Public Sub CopyTo(ByRef DT As DataTable)
 
-        Dim mRow As DataRow
-        mRow = m_Row
         m_Row = DT.NewRow
         DT.Rows.Add(m_Row)
         CopyTo(m_Row)
-        mRow = Nothing
 
     End Sub
 
@@ -335,7 +328,7 @@ Public Class clsDropItem
 
             .Item("GroupId") = m_GroupId
             .Item("ItemId") = m_Id
-            .Item("Name") = (m_Name)
+            .Item("Name") = m_Name
             .Item("Min") = m_Min
             .Item("Max") = m_Max
             .Item("Rate") = m_Rate

@@ -728,7 +728,7 @@ Finished:
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
-            pGroup = CType(pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            pGroup = pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
@@ -752,7 +752,7 @@ Finished:
         End If
         Dim pNpc As clsNpcData = GetNpcById(CLng(e.Row.Item("MonsterId")))
         If Not pNpc Is Nothing Then
-            Dim pGroup As clsDropGroup = CType(pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            Dim pGroup As clsDropGroup = pNpc.m_AdditionalDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             Dim pDrop As clsDropItem
 
             Select Case e.Action
@@ -782,7 +782,7 @@ Finished:
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
-            pGroup = CType(pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            pGroup = pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
@@ -806,7 +806,7 @@ Finished:
         End If
         Dim pNpc As clsNpcData = GetNpcById(CLng(e.Row.Item("MonsterId")))
         If Not pNpc Is Nothing Then
-            Dim pGroup As clsDropGroup = CType(pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            Dim pGroup As clsDropGroup = pNpc.m_NormalDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             If pGroup Is Nothing Then Exit Sub
             Dim pDrop As clsDropItem
 
@@ -831,7 +831,7 @@ Finished:
         If e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Then
             pNpc = GetNpcById(CLng(e.Row.Item("MonsterId")))
             If pNpc Is Nothing Then Exit Sub
-            pGroup = CType(pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            pGroup = pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             If pGroup Is Nothing Then Exit Sub
         End If
         Dim pDrop As clsDropItem
@@ -855,7 +855,7 @@ Finished:
         End If
         Dim pNpc As clsNpcData = GetNpcById(CLng(e.Row.Item("MonsterId")))
         If Not pNpc Is Nothing Then
-            Dim pGroup As clsDropGroup = CType(pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId"))), clsDropGroup)
+            Dim pGroup As clsDropGroup = pNpc.m_SpoilDrops.GetDropGroup(CLng(e.Row.Item("GroupId")))
             If pGroup Is Nothing Then Exit Sub
             Dim pDrop As clsDropItem
 
@@ -1343,7 +1343,7 @@ Finished:
                                     ' Dropped items always go into additional drop group 2 with
                                     ' min and max set to 1. NPCs without that group are logged and
                                     ' skipped.
-                                    Dim pG As clsDropGroup = CType(pN.m_AdditionalDrops.GetDropGroup(2), clsDropGroup)
+                                    Dim pG As clsDropGroup = pN.m_AdditionalDrops.GetDropGroup(2)
                                     If Not pG Is Nothing Then
                                         Dim pD As New clsDropItem("")
                                         With pD
