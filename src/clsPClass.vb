@@ -45,8 +45,5 @@ Public Class clsPClass
         DT.AcceptChanges()
     End Sub
     Sub Write(ByRef SW As System.IO.StreamWriter)
-        With SW
-        End With
-
     End Sub
 End Class

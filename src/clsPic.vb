@@ -42,7 +42,7 @@ Public Class clsPic
         Set(ByVal value As Single)
             ' The floor keeps the zoom above zero. OnPaint divides by it, and the scroll size is
             ' scaled by it.
-            If value < 0 OrElse value < 0.00001 Then
+            If value < 0.00001 Then
                 value = 0.00001F
             End If
 
