@@ -154,33 +154,30 @@ Public Class frmFilters
     ''' </summary>
     Private Sub FilterData()
         Dim C As Control
-        Dim sDEX As String, sTMP As String
+        Dim sFilter As String, sTMP As String
         For Each C In Me.Controls
             ' Matches exact type names only, so labels and the button add nothing.
             Select Case C.GetType.ToString
                 Case GetType(CheckBox).ToString
-                    Dim calendar As CheckBox = DirectCast(C, CheckBox)
-                    With calendar
+                    With DirectCast(C, CheckBox)
                         Select Case .CheckState
                             Case CheckState.Checked
-                                If sDEX <> "" Then sDEX = sDEX + " AND "
-                                sDEX = sDEX + "(" & C.Tag & " <> 0)"
+                                If sFilter <> "" Then sFilter = sFilter + " AND "
+                                sFilter = sFilter + "(" & C.Tag & " <> 0)"
                             Case CheckState.Unchecked
-                                If sDEX <> "" Then sDEX = sDEX + " AND "
-                                sDEX = sDEX + "(" & C.Tag & " = 0)"
+                                If sFilter <> "" Then sFilter = sFilter + " AND "
+                                sFilter = sFilter + "(" & C.Tag & " = 0)"
                         End Select
                     End With
                 Case GetType(TextBox).ToString
-                    Dim calendar As TextBox = DirectCast(C, TextBox)
-                    With calendar
+                    With DirectCast(C, TextBox)
                         If .Text <> "" Then
-                            If sDEX <> "" Then sDEX = sDEX + " AND "
-                            sDEX = sDEX + "(" & C.Tag & " LIKE '%" & LikeText(.Text) & "%')"
+                            If sFilter <> "" Then sFilter = sFilter + " AND "
+                            sFilter = sFilter + "(" & C.Tag & " LIKE '%" & LikeText(.Text) & "%')"
                         End If
                     End With
                 Case GetType(CheckedListBox).ToString
-                    Dim calendar As CheckedListBox = DirectCast(C, CheckedListBox)
-                    With calendar
+                    With DirectCast(C, CheckedListBox)
                         Dim o As Object
                         For Each o In .CheckedItems
                             ' Items are distinct, so only the first checked item opens the
@@ -193,10 +190,10 @@ Public Class frmFilters
                         Next
                         If sTMP <> "" Then
                             sTMP = sTMP & " )"
-                            If sDEX <> "" Then
-                                sDEX = sDEX & " AND " & sTMP
+                            If sFilter <> "" Then
+                                sFilter = sFilter & " AND " & sTMP
                             Else
-                                sDEX = sTMP
+                                sFilter = sTMP
                             End If
                             ' Reset so the next list starts empty.
                             sTMP = ""
@@ -206,7 +203,7 @@ Public Class frmFilters
         Next
         ' A bad expression is logged rather than raised.
         Try
-            m_DV.RowFilter = sDEX
+            m_DV.RowFilter = sFilter
         Catch
             modLog.Log("Filters Error")
         End Try

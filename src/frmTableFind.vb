@@ -72,16 +72,14 @@ Partial Public Class frmTableFind
                 DoFilter()
             Case FormStyle.STYLE_FIND
 
-                Dim m_View As DataView
-                m_View = m_DT.DefaultView
+                Dim pView As DataView = m_DT.DefaultView
                 Try
-                    m_View.Sort = CStr(lstFields.SelectedItem)
-                    Dim pPos As Integer = m_View.Find(txtText.Text)
+                    pView.Sort = CStr(lstFields.SelectedItem)
+                    Dim pPos As Integer = pView.Find(txtText.Text)
                     If pPos >= 0 Then Me.Owner.BindingContext(m_DT).Position = pPos
                 Catch
                     Log("Find Error")
                 End Try
-                m_View = Nothing
 
         End Select
     End Sub
@@ -92,16 +90,14 @@ Partial Public Class frmTableFind
                 DoFilter()
             Case FormStyle.STYLE_FIND
 
-                Dim m_View As DataView
-                m_View = m_DT.DefaultView
+                Dim pView As DataView = m_DT.DefaultView
                 Try
-                    m_View.Sort = CStr(lstFields.SelectedItem)
-                    Dim pPos As Integer = m_View.Find(txtText.Text)
+                    pView.Sort = CStr(lstFields.SelectedItem)
+                    Dim pPos As Integer = pView.Find(txtText.Text)
                     If pPos >= 0 Then Me.Owner.BindingContext(m_DT).Position = pPos
                 Catch
                     Log("Find Error")
                 End Try
-                m_View = Nothing
 
         End Select
     End Sub
