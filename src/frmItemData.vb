@@ -503,16 +503,16 @@ Public Class frmItemData
     Private Sub grdItems_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdItems.MouseDown
         Dim pRows As ArrayList = GetSelectedRows(Me, Me.grdItems)
         If pRows.Count > 0 Then
-            Dim pStats As New ArrayList
+            Dim pItems As New ArrayList
             For Each pRow As DataRow In pRows
                 ' The dragged data is the list of clsItem objects, looked up by the "IntId" column
                 ' rather than column 0.
-                pStats.Add(Me.GetItem(CType(pRow("IntId"), Long)))
+                pItems.Add(Me.GetItem(CType(pRow("IntId"), Long)))
             Next
 
             ' DoDragDrop does not return until the drag ends. Any mouse press with rows selected
             ' starts one.
-            Me.grdItems.DoDragDrop(pStats, DragDropEffects.Copy Or DragDropEffects.Link)
+            Me.grdItems.DoDragDrop(pItems, DragDropEffects.Copy Or DragDropEffects.Link)
 
         End If
     End Sub

@@ -886,10 +886,10 @@ Finished:
             For Each pCol As System.Data.DataColumn In L2Control.m_gItemData.Columns
                 pTable.Columns.Add(pCol.ColumnName, pCol.DataType)
             Next
-            Dim papl As Long
+            Dim pIndex As Long
             For Each pRow As Data.DataRow In L2Control.m_gItemData.Rows
-                papl = FindInTable(Me.DTNpcADropGroupItems, "Name", pRow.Item("Name"))
-                If papl = -1 Then
+                pIndex = FindInTable(Me.DTNpcADropGroupItems, "Name", pRow.Item("Name"))
+                If pIndex = -1 Then
                     pTable.Rows.Add(pRow.ItemArray)
                 End If
             Next
@@ -908,10 +908,10 @@ Finished:
             .Add("Item", GetType(String))
         End With
 
-        Dim pL As Long
+        Dim pIndex As Long
         For Each pRow As System.Data.DataRow In L2Control.m_DtItem.Rows
-            pL = FindInTable(DTNpcADropGroupItems, "Name", pRow.Item("Item"))
-            If pL = -1 Then
+            pIndex = FindInTable(DTNpcADropGroupItems, "Name", pRow.Item("Item"))
+            If pIndex = -1 Then
                 pTable.Rows.Add(New Object() {pRow.Item("Id"), pRow.Item("Item")})
             End If
         Next
@@ -994,7 +994,7 @@ Finished:
     ''' Only NPCs of type "warrior" are changed, and other types keep their rates. The global item
     ''' list is required. Without it the routine stops before touching any NPC.
     ''' </summary>
-    Private Sub cmbInitRates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInitRates.Click
+    Private Sub cmdInitRates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInitRates.Click
         If Not L2Control.GItemLoaded Then
             MsgBox("Please Create Global Item List before using Init Rates", MsgBoxStyle.Critical, "Warning")
             Exit Sub
@@ -1293,10 +1293,10 @@ Finished:
         Dim pKeyState As Integer = e.KeyState
         If pKeyState = 0 AndAlso Control.MouseButtons = MouseButtons.Left Then pKeyState = If(Control.ModifierKeys = Keys.Control, 9, 1)
         If e.Data.GetDataPresent(GetType(ArrayList)) Then
-            Dim pTransactions As ArrayList = CType(e.Data.GetData(GetType(ArrayList)), ArrayList)
-            If pTransactions.Count > 0 Then
+            Dim pDragged As ArrayList = CType(e.Data.GetData(GetType(ArrayList)), ArrayList)
+            If pDragged.Count > 0 Then
                 ' The first element's type alone decides how the whole list is handled.
-                Select Case pTransactions(0).GetType.ToString
+                Select Case pDragged(0).GetType.ToString
                     Case GetType(clsItem).ToString
                         ' KeyState 9 is the left button (1) plus Ctrl (8), and any other state
                         ' refuses the drop. While items hover, the row under the cursor is
@@ -1328,10 +1328,10 @@ Finished:
             ' items or NPCs to the model a second time.
             Me.Loading(True)
             If e.Effect = DragDropEffects.Copy Then
-                Dim pTransactions As ArrayList = CType(e.Data.GetData(GetType(ArrayList)), ArrayList)
-                If pTransactions.Count > 0 Then
+                Dim pDragged As ArrayList = CType(e.Data.GetData(GetType(ArrayList)), ArrayList)
+                If pDragged.Count > 0 Then
 
-                    Select Case pTransactions(0).GetType.ToString
+                    Select Case pDragged(0).GetType.ToString
                         Case GetType(clsItem).ToString
                             Dim pI As clsItem
                             Dim pN As clsNpcData
@@ -1339,7 +1339,7 @@ Finished:
                             Dim pRows As ArrayList = GetSelectedRows(Me, Me.grdNpcData)
                             For Each pRow As Data.DataRow In pRows
                                 pN = GetNpc(CLng(pRow.Item("IntId")))
-                                For Each pI In pTransactions
+                                For Each pI In pDragged
                                     ' Dropped items always go into additional drop group 2 with
                                     ' min and max set to 1. NPCs without that group are logged and
                                     ' skipped.
@@ -1364,7 +1364,7 @@ Finished:
 
                             Log("Stop Adding items")
                         Case GetType(clsNpcData).ToString
-                            For Each pN As clsNpcData In pTransactions
+                            For Each pN As clsNpcData In pDragged
                                 If Not pN Is Nothing Then
                                     If e.Effect = DragDropEffects.Copy Then
                                         If GetNpcById(pN.GetId) Is Nothing Then
@@ -1374,12 +1374,12 @@ Finished:
                                             ' LoadFile reads a file.
                                             Dim pCopy As New ArrayList
                                             LoadSplitData("npc_begin", "npc_end", pCopy, True, pN.Encode)
-                                            Dim pCNN As clsNpcData = pCopy(0)
-                                            Me.m_NpcData.Add(pCNN)
+                                            Dim pNewNpc As clsNpcData = pCopy(0)
+                                            Me.m_NpcData.Add(pNewNpc)
                                             Dim pRowN As DataRow = DTNpc.NewRow
-                                            pCNN.CopyTo(pRowN, True)
+                                            pNewNpc.CopyTo(pRowN, True)
                                             DTNpc.Rows.Add(pRowN)
-                                            With pCNN
+                                            With pNewNpc
                                                 .CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
                                                 .CopyADropGroupsTo(DTNpcADropGroups)
                                                 .CopyADropGroupItemsTo(DTNpcADropGroupItems)

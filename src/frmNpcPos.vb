@@ -51,8 +51,8 @@ Public Class frmNpcPos
     ''' </summary>
     Public Function GetTerritoryByNpcMaker(ByRef pNpcMaker As clsNpcMaker) As clsTerritory
         For Each Territory As clsTerritory In m_TerritoryData
-            For Each Information As String In pNpcMaker.m_Name
-                If Information.ToLower().Equals(Territory.m_Name.ToLower()) Then
+            For Each pName As String In pNpcMaker.m_Name
+                If pName.ToLower().Equals(Territory.m_Name.ToLower()) Then
                     Return Territory
                 End If
             Next
@@ -188,7 +188,7 @@ Public Class frmNpcPos
 #Region "DataTable Control"
     Private WithEvents DTTErritory As New DataTable("Territory")
     Private WithEvents DTNpcMaker As New DataTable("NpcMaker")
-    Private Sub DTItems_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowChanged
+    Private Sub DTTerritory_RowChanged(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowChanged
         If Not m_IsLoading Then
             Select Case e.Action
                 Case DataRowAction.Add
@@ -206,7 +206,7 @@ Public Class frmNpcPos
         End If
     End Sub
 
-    Private Sub DTItems_RowDeleting(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowDeleting
+    Private Sub DTTerritory_RowDeleting(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles DTTErritory.RowDeleting
         If Not (m_IsLoading) Then
             Select Case e.Action
                 Case DataRowAction.Delete

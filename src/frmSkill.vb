@@ -326,9 +326,7 @@ Public Class frmSkill
     ''' Nothing.
     ''' </summary>
     Public Function GetView() As DataView
-        Dim DT As DataView
-        DT = CType(Me.grdSkill.DataSource, DataTable).DefaultView
-        Return DT
+        Return CType(Me.grdSkill.DataSource, DataTable).DefaultView
     End Function
 
     Private Sub mnuFilters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilters.Click

@@ -48,7 +48,7 @@ Partial Public Class frmSkillAcquire
         If m_SkillData.Count > 0 Then Return CType(m_SkillData.Item(0), clsSkill)
     End Function
 
-    Public Function LoadItem(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
+    Public Function LoadSkill(ByRef pBuffer As String, Optional ByRef Progress As clsProg = Nothing)
         Dim SkillList As ArrayList
         Dim SkillBuffer As String
         Dim Node As TreeNode
@@ -78,17 +78,17 @@ Partial Public Class frmSkillAcquire
 
     Public Function LoadFile(ByVal Filename As String) As Boolean
         Me.Text = "SKILL ACQUIRE [" & Filename & "]"
-        Dim Result As String
+        Dim Buffer As String
         Dim pSkill As clsSkill
         Dim pProg As New clsProg(Me.ParentForm)
 
-        Result = GetFileBuffer(Filename)
+        Buffer = GetFileBuffer(Filename)
 
         Me.Enabled = False
         m_IsLoading = True
 
         pProg.SetInfo("Loading Skills's")
-        LoadItem(Result, pProg)
+        LoadSkill(Buffer, pProg)
         pProg.SetValue(0)
         pProg.SetMax(m_SkillData.Count)
 
@@ -123,11 +123,11 @@ Partial Public Class frmSkillAcquire
 
     Public Function GetViewRows() As ArrayList
         Dim Rows As New ArrayList
-        Dim NotUsed As DataRowView
+        Dim pRowView As DataRowView
         ' DefaultView yields rows in the current filter and sort order, so the export follows the
         ' filters window.
-        For Each NotUsed In GetView()
-            Rows.Add(NotUsed.Row)
+        For Each pRowView In GetView()
+            Rows.Add(pRowView.Row)
         Next
         Return Rows
     End Function
@@ -372,7 +372,7 @@ SaveDone:
 
     Public Sub ViewNode(ByRef Node As TreeNode)
         If Node Is Nothing Then Exit Sub
-        ' Nodes without a Tag, such as the "Skills" root added in LoadItem, leave the grid as it
+        ' Nodes without a Tag, such as the "Skills" root added in LoadSkill, leave the grid as it
         ' is.
         If Node.Tag Is Nothing Then Exit Sub
 
