@@ -15,7 +15,7 @@ Public Class frmGeodata
     ''' it stops and returns False; otherwise it returns True.
     ''' </summary>
     Public Function LoadGeodata() As Boolean
-        Dim _dlg As New OpenFileDialog, _path As String, _result As Boolean = True
+        Dim _dlg As New OpenFileDialog, _result As Boolean = True
 
         With _dlg
             .ShowDialog(Me)
@@ -24,15 +24,14 @@ Public Class frmGeodata
 
                 Me.Text = "GEODATA [" & .FileName & "]"
 
-                Dim fi As New System.IO.FileInfo(.FileName)
                 Dim _reader As New System.IO.BinaryReader(System.IO.File.Open(.FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read))
                 Dim _blocks As Long, _complex As Long, _multilayer As Long, _min As Long, _max As Long
                 Dim _type As Integer
                 Dim _header As Byte()
                 Dim _vector, _height, _spawnz As UInteger
                 Dim _value As Integer
-                Dim _e1, _e2 As String
-                Dim _row, _col As Object
+                Dim _e1, _e2 As Integer
+                Dim _row, _col As Integer
                 _blocks = 0 : _complex = 0 : _min = 0 : _multilayer = 0
                 Dim _al As New ArrayList
                 ' The file starts with 6 bytes and three UInt32 values, 18 bytes in all, before
@@ -49,7 +48,7 @@ Public Class frmGeodata
                     _e1 = _reader.ReadByte
                     _e2 = _reader.ReadByte
                     ' Joins two bytes low byte first, e.g. 64 and 0 give 64.
-                    _type = CDbl(_e1) + CDbl(_e2) * 256
+                    _type = _e1 + _e2 * 256
                     'Reordering bytes back to correct representation for UNICODE type calculations (short).
                     If _type > _max Then _max = _type
                     If Not _al.Contains(_type) Then _al.Add(_type)
@@ -96,7 +95,6 @@ Public Class frmGeodata
                 End While
                 _reader.Close()
                 _al.Sort()
-                _blocks = _blocks : _complex = _complex : _min = _min : _multilayer = _multilayer : _al = _al
 
             End If
         End With

@@ -34,10 +34,10 @@ Public Class frmServerCached
         s(10) = ""
 
         ' Empty s(10) still leaves a tab before vbCrLf, so the line ends "SampleUser", tab, CRLF.
-        Dim ss As String = String.Format("12" + vbTab + "{0}" + vbTab + "{1}" + vbTab + "{2}" + vbTab + "{3}" + vbTab + "{4}" + vbTab + "{5}" + vbTab + "{6}" + vbTab + "{7}" + vbTab + "{8}" + vbTab + "{9}" + vbTab + "{10}" + vbCrLf, s)
+        Dim pPacket As String = String.Format("12" + vbTab + "{0}" + vbTab + "{1}" + vbTab + "{2}" + vbTab + "{3}" + vbTab + "{4}" + vbTab + "{5}" + vbTab + "{6}" + vbTab + "{7}" + vbTab + "{8}" + vbTab + "{9}" + vbTab + "{10}" + vbCrLf, s)
         If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         ' The box text, as "address:port", goes to Send unparsed.
-        Dim z = m_Sock.Send(txtServer.Text, ss, "")
+        m_Sock.Send(txtServer.Text, pPacket, "")
         m_Sock = Nothing
         MsgBox("Done")
     End Sub
