@@ -108,10 +108,10 @@ Module L2Control
     ''' </summary>
     Function LoadMainFiles(Optional ByRef ParentFrm As Form = Nothing) As Boolean
         Dim File As FileInfo
-        Dim FileObj As clsProg
+        Dim Progress As clsProg
         Dim Col As Collection
         Dim strTemp As String
-        Dim TmpVar() As String
+        Dim Parts() As String
 
         Dim CurDir As String = IO.Directory.GetCurrentDirectory
         'Read Items
@@ -156,8 +156,8 @@ Module L2Control
         End With
 
 
-        FileObj = New clsProg(ParentFrm)
-        With FileObj
+        Progress = New clsProg(ParentFrm)
+        With Progress
             .SetInfo("Initializing...")
             Col = GetFileLines(CurDir & "\item_pch.txt")
             .SetValue(0)
@@ -169,9 +169,9 @@ Module L2Control
                     ' non-blank line without "=" throws here, and an id that does not convert to
                     ' Long fails the row add; neither is caught. No key is set, so duplicate ids
                     ' both load and Find returns one of them.
-                    TmpVar = strTemp.Split("=")
-                    m_DtItem.Rows.Add(New Object() {TmpVar(1).Trim, TmpVar(0).Trim})
-                    .SetInfo2(TmpVar(0))
+                    Parts = strTemp.Split("=")
+                    m_DtItem.Rows.Add(New Object() {Parts(1).Trim, Parts(0).Trim})
+                    .SetInfo2(Parts(0))
                 End If
                 ' PerformStep returning False means the load was cancelled.
                 If Not .PerformStep() Then GoTo CleanUp
@@ -183,9 +183,9 @@ Module L2Control
             For Each strTemp In Col
                 If strTemp.Trim.Length > 0 Then
 
-                    TmpVar = strTemp.Split("=")
-                    m_DtSkill.Rows.Add(New Object() {TmpVar(1).Trim, TmpVar(0).Trim})
-                    .SetInfo2(TmpVar(0))
+                    Parts = strTemp.Split("=")
+                    m_DtSkill.Rows.Add(New Object() {Parts(1).Trim, Parts(0).Trim})
+                    .SetInfo2(Parts(0))
                 End If
                 If Not .PerformStep() Then GoTo CleanUp
             Next
@@ -196,12 +196,12 @@ Module L2Control
 
             For Each strTemp In Col
                 If strTemp.Trim.Length > 0 Then
-                    TmpVar = strTemp.Split("=")
+                    Parts = strTemp.Split("=")
 
                     ' Only the last six characters of the id text are kept, so "1234567" becomes
                     ' "234567".
-                    m_DtNpc.Rows.Add(New Object() {Right(TmpVar(1), 6).Trim, TmpVar(0).Trim})
-                    .SetInfo2(TmpVar(0))
+                    m_DtNpc.Rows.Add(New Object() {Right(Parts(1), 6).Trim, Parts(0).Trim})
+                    .SetInfo2(Parts(0))
                 End If
                 If Not .PerformStep() Then GoTo CleanUp
 

@@ -3,22 +3,22 @@ Module modCollection
     ''' This adds references in order to a VB Collection, which indexes from 1.
     ''' </summary>
     Function ToCollection(ByRef pArray As ArrayList) As Collection
-        Dim strValue As Object
+        Dim pItem As Object
 
-        Dim tmpArray As New Collection
-        For Each strValue In pArray
-            tmpArray.Add(strValue)
+        Dim pCollection As New Collection
+        For Each pItem In pArray
+            pCollection.Add(pItem)
         Next
-        Return tmpArray
+        Return pCollection
     End Function
     ''' <summary>
     ''' This appends, and the target is not cleared first.
     ''' </summary>
     Sub CopyArray(ByRef SourceArray As ArrayList, ByRef TargetArray As ArrayList)
-        Dim strValue As Object
+        Dim pItem As Object
 
-        For Each strValue In SourceArray
-            TargetArray.Add(strValue)
+        For Each pItem In SourceArray
+            TargetArray.Add(pItem)
         Next
     End Sub
 End Module

@@ -1,6 +1,6 @@
 Module modValues
 
-#Region " String Property Splower "
+#Region " String Property Splitter "
     Public Function SplitPropertyString(ByVal pStr As String, ByRef pLeft As String, ByRef pRight As String)
         Dim p() As String = Split(pStr, "=")
         If p.Length > 0 Then pLeft = p(0)
