@@ -585,7 +585,7 @@ Finished:
         Return LoadSplitData("npc_begin", "npc_end", m_NpcData, True, pBuffer, "Parsing Npc's", Progress, True)
 
     End Function
-    Private Sub Rates_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles numDrops.Enter, numAdena.Enter, numXP.Enter, numSP.Enter, numSP.Enter, numSpoil.Enter, numSpoilMax.Enter, numSpoilMin.Enter, numDropMax.Enter, numDropMin.Enter
+    Private Sub Rates_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles numDrops.Enter, numAdena.Enter, numXP.Enter, numSP.Enter, numSpoil.Enter, numSpoilMax.Enter, numSpoilMin.Enter, numDropMax.Enter, numDropMin.Enter
         ' Selecting the first 10 characters on entry lets a typed value replace the old one.
         CType(sender, NumericUpDown).Select(0, 10)
     End Sub
