@@ -60,9 +60,9 @@ Partial Public Class frmTableFind
         DoUse()
     End Sub
     ''' <summary>
-    ''' This runs on every keystroke as well as on the button. In find style the table's shared
-    ''' DefaultView is sorted on the field, which every control bound to that view follows, and the
-    ''' owner's grid moves to the row found. With no field selected, or text that the field can't
+    ''' This runs on every keystroke, on a change of field and on the button. In find style the
+    ''' table's shared DefaultView is sorted on the field, which every control bound to that view
+    ''' follows, and the owner's grid moves to the row found. With no field selected, or text that the field can't
     ''' hold, nothing is found and this is only logged.
     ''' </summary>
     Sub DoUse()
@@ -84,22 +84,7 @@ Partial Public Class frmTableFind
         End Select
     End Sub
     Private Sub lstFields_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstFields.SelectedIndexChanged
-        Select Case m_Style
-            Case FormStyle.STYLE_FILTER
-
-                DoFilter()
-            Case FormStyle.STYLE_FIND
-
-                Dim pView As DataView = m_DT.DefaultView
-                Try
-                    pView.Sort = CStr(lstFields.SelectedItem)
-                    Dim pPos As Integer = pView.Find(txtText.Text)
-                    If pPos >= 0 Then Me.Owner.BindingContext(m_DT).Position = pPos
-                Catch
-                    Log("Find Error")
-                End Try
-
-        End Select
+        DoUse()
     End Sub
 
     ''' <summary>
