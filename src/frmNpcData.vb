@@ -230,6 +230,16 @@ lp:
     Private relADID As DataRelation
     Private relSD As DataRelation
 
+    ''' <summary>
+    ''' Adds rows for the NPC's normal drop items, additional drop groups and items, and spoil items.
+    ''' </summary>
+    Private Sub CopyDropRows(ByVal pNpc As clsNpcData)
+        pNpc.CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
+        pNpc.CopyADropGroupsTo(DTNpcADropGroups)
+        pNpc.CopyADropGroupItemsTo(DTNpcADropGroupItems)
+        pNpc.CopySpoilItemsTo(DTNpcSpoilItems)
+    End Sub
+
     Function LoadFile(ByVal Filename As String) As Boolean
         ' Columns are added here, so the form loads a file once. A second call would add the same
         ' column names again.
@@ -266,10 +276,7 @@ lp:
             pNpc.CopyTo(pRowN, True)
             DTNpc.Rows.Add(pRowN)
 
-            pNpc.CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
-            pNpc.CopyADropGroupsTo(DTNpcADropGroups)
-            pNpc.CopyADropGroupItemsTo(DTNpcADropGroupItems)
-            pNpc.CopySpoilItemsTo(DTNpcSpoilItems)
+            CopyDropRows(pNpc)
         Next
         ' The relations are created after all rows exist, so their constraints check the complete
         ' data at once.
@@ -638,17 +645,14 @@ Finished:
                 Exit Sub
         End Select
         ' CopyFrom parsed the drop lists anew, so the NPC's drop rows are replaced by rows of the new
-        ' drop objects, as LoadFile copies them.
+        ' drop objects, copied as LoadFile copies them.
         Loading(True)
         For Each pRel As DataRelation In New DataRelation() {relADID, relAD, relND, relSD}
             For Each pDrop As DataRow In e.Row.GetChildRows(pRel)
                 pDrop.Table.Rows.Remove(pDrop)
             Next
         Next
-        pNpc.CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
-        pNpc.CopyADropGroupsTo(DTNpcADropGroups)
-        pNpc.CopyADropGroupItemsTo(DTNpcADropGroupItems)
-        pNpc.CopySpoilItemsTo(DTNpcSpoilItems)
+        CopyDropRows(pNpc)
         Loading(False)
     End Sub
 
@@ -1379,12 +1383,7 @@ Finished:
                                             Dim pRowN As DataRow = DTNpc.NewRow
                                             pNewNpc.CopyTo(pRowN, True)
                                             DTNpc.Rows.Add(pRowN)
-                                            With pNewNpc
-                                                .CopyNDropGroupItemsTo(DTNpcNDropGroupItems)
-                                                .CopyADropGroupsTo(DTNpcADropGroups)
-                                                .CopyADropGroupItemsTo(DTNpcADropGroupItems)
-                                                .CopySpoilItemsTo(DTNpcSpoilItems)
-                                            End With
+                                            CopyDropRows(pNewNpc)
                                         Else
                                             Log("Skipping NPC, id:" & pN.GetId & " name:" & pN.GetV("name") & " reason:already exist!")
                                         End If
